@@ -10,8 +10,6 @@ Imports System.Windows.Threading
 Partial Public Class ogrenciarama
     Inherits System.Windows.Window
 
-    Friend WithEvents DataGridView1 As System.Windows.Controls.DataGrid
-    Friend WithEvents kurumkodu As System.Windows.Controls.ComboBox
     Friend WithEvents ogrencino As System.Windows.Controls.TextBox
     Friend WithEvents ogrenciadi As System.Windows.Controls.TextBox
     Friend WithEvents DateTimePicker1 As System.Windows.Controls.DatePicker
@@ -20,7 +18,6 @@ Partial Public Class ogrenciarama
     Friend WithEvents ogrencilabel As System.Windows.Controls.Label
     Friend WithEvents siralabel As System.Windows.Controls.Label
     Friend WithEvents yuzdeliklabel As System.Windows.Controls.Label
-    Friend WithEvents ProgressBar1 As System.Windows.Controls.ProgressBar
     Friend WithEvents DateTimePicker2 As System.Windows.Controls.DatePicker
     Friend WithEvents turkceort As System.Windows.Controls.Label
     Friend WithEvents sosort As System.Windows.Controls.Label

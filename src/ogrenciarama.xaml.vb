@@ -80,10 +80,8 @@ Partial Public Class ogrenciarama
     Friend WithEvents Button5 As System.Windows.Controls.Button
     Friend WithEvents Button7 As System.Windows.Controls.Button
     Friend WithEvents Button6 As System.Windows.Controls.Button
-    Friend WithEvents sinifsec As System.Windows.Controls.ComboBox
     Friend WithEvents tekyazdir As System.Windows.Controls.Button
     Friend WithEvents tekyazdirgrafikli As System.Windows.Controls.Button
-    Friend WithEvents yardim As System.Windows.Controls.Image
     Friend WithEvents kaydet As System.Windows.Controls.Button
 
     Dim b As Integer = 0
