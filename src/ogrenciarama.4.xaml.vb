@@ -146,9 +146,9 @@ Partial Public Class ogrenciarama
                                Brushes.Black, solbosluk + 455 + 20, ustbosluk + 0.5 + satiraraligi * 5)
         ev.Graphics.DrawString("İNGİLİZCE", Printfont2,
                                Brushes.Black, solbosluk + 523 + 20, ustbosluk + 0.5 + satiraraligi * 5)
-        ev.Graphics.DrawString("FEN B.", Printfont2,
-                               Brushes.Black, solbosluk + 605 + 20, ustbosluk + 0.5 + satiraraligi * 5)
         ev.Graphics.DrawString("MATEMATİK", Printfont2,
+                               Brushes.Black, solbosluk + 605 + 20, ustbosluk + 0.5 + satiraraligi * 5)
+        ev.Graphics.DrawString("FEN B.", Printfont2,
                                Brushes.Black, solbosluk + 667 + 20, ustbosluk + 0.5 + satiraraligi * 5)
         ev.Graphics.DrawString("TOPLAM", Printfont2,
                                Brushes.Black, solbosluk + 751 + 20, ustbosluk + 0.5 + satiraraligi * 5)

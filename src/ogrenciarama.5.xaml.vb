@@ -44,8 +44,8 @@ Partial Public Class ogrenciarama
         ev.Graphics.DrawString("SOSYAL", font2, System.Drawing.Brushes.Black, solbosluk + 380 + 20, ustbosluk + 0.5 + satiraraligi * 5)
         ev.Graphics.DrawString("DİN K.", font2, System.Drawing.Brushes.Black, solbosluk + 455 + 20, ustbosluk + 0.5 + satiraraligi * 5)
         ev.Graphics.DrawString("İNGİLİZCE", font2, System.Drawing.Brushes.Black, solbosluk + 523 + 20, ustbosluk + 0.5 + satiraraligi * 5)
-        ev.Graphics.DrawString("FEN B.", font2, System.Drawing.Brushes.Black, solbosluk + 605 + 20, ustbosluk + 0.5 + satiraraligi * 5)
-        ev.Graphics.DrawString("MATEMATİK", font2, System.Drawing.Brushes.Black, solbosluk + 667 + 20, ustbosluk + 0.5 + satiraraligi * 5)
+        ev.Graphics.DrawString("MATEMATİK", font2, System.Drawing.Brushes.Black, solbosluk + 605 + 20, ustbosluk + 0.5 + satiraraligi * 5)
+        ev.Graphics.DrawString("FEN B.", font2, System.Drawing.Brushes.Black, solbosluk + 667 + 20, ustbosluk + 0.5 + satiraraligi * 5)
         ev.Graphics.DrawString("TOPLAM", font2, System.Drawing.Brushes.Black, solbosluk + 751 + 20, ustbosluk + 0.5 + satiraraligi * 5)
         ' SIRALAMA covers the five ranking columns between 890 and 1115, so it is pushed right to
         ' sit inside that span.

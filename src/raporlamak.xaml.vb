@@ -214,7 +214,7 @@ Public Class raporlamak
                     For a = 0 To sinifistem.Count - 1
                         If yenikurum.sinifs.Count = 0 Then
                             If sinifistem.Item(a).Substring(0, 1) = "1" Then
-                                If sinifistem.Item(a).Substring(1, 2) = "/" Then
+                                If sinifistem.Item(a).Substring(1, 1) = "/" Then
                                     yenikurum.sinifs.Add(sinifistem.Item(a).Substring(0, 1))
                                 Else
                                     yenikurum.sinifs.Add(sinifistem.Item(a).Substring(0, 2))
@@ -227,7 +227,7 @@ Public Class raporlamak
                             Dim buyukta As Boolean = False
                             Dim yenisinif As String = ""
                             If sinifistem.Item(a).Substring(0, 1) = "1" Then
-                                If sinifistem.Item(a).Substring(1, 2) = "/" Then
+                                If sinifistem.Item(a).Substring(1, 1) = "/" Then
                                     yenisinif = sinifistem.Item(a).Substring(0, 1)
                                 Else
                                     yenisinif = sinifistem.Item(a).Substring(0, 2)
@@ -594,7 +594,7 @@ Public Class raporlamak
         Next
 
         If sinifduzeyi1.Substring(0, 1) = "1" Then
-            If sinifduzeyi1.Substring(1, 2) = "/" Then
+            If sinifduzeyi1.Substring(1, 1) = "/" Then
                 sinifduzeyi1 = sinifduzeyi1.Substring(0, 1)
             Else
                 sinifduzeyi1 = sinifduzeyi1.Substring(0, 2)
@@ -618,7 +618,7 @@ Public Class raporlamak
                 If okuma.Item(0).ToString.ToUpper = sinavagirenokullistesi(a).okulkodu Then
                     sinifduzeyi2 = ""
                     If okuma.Item(1).ToString.Substring(0, 1) = "1" Then
-                        If okuma.Item(1).ToString.Substring(1, 2) = "/" Then
+                        If okuma.Item(1).ToString.Substring(1, 1) = "/" Then
                             sinifduzeyi2 = okuma.Item(1).ToString.Substring(0, 1)
                         Else
                             sinifduzeyi2 = okuma.Item(1).ToString.Substring(0, 2)
@@ -1131,7 +1131,7 @@ Public Class raporlamak
                 For a = 0 To sinifistem.Count - 1
                     If sinifistem2.Count = 0 Then
                         If sinifistem.Item(a).Substring(0, 1) = "1" Then
-                            If sinifistem.Item(a).Substring(1, 2) = "/" Then
+                            If sinifistem.Item(a).Substring(1, 1) = "/" Then
                                 sinifistem2.Add(sinifistem.Item(a).Substring(0, 1))
                             Else
                                 sinifistem2.Add(sinifistem.Item(a).Substring(0, 2))
@@ -1144,7 +1144,7 @@ Public Class raporlamak
                         Dim buyukta As Boolean = False
                         Dim yenisinif As String = ""
                         If sinifistem.Item(a).Substring(0, 1) = "1" Then
-                            If sinifistem.Item(a).Substring(1, 2) = "/" Then
+                            If sinifistem.Item(a).Substring(1, 1) = "/" Then
                                 yenisinif = sinifistem.Item(a).Substring(0, 1)
                             Else
                                 yenisinif = sinifistem.Item(a).Substring(0, 2)
@@ -1222,7 +1222,7 @@ Public Class raporlamak
                 For a = 0 To sinifistem.Count - 1
                     If sinifistem2.Count = 0 Then
                         If sinifistem.Item(a).Substring(0, 1) = "1" Then
-                            If sinifistem.Item(a).Substring(1, 2) = "/" Then
+                            If sinifistem.Item(a).Substring(1, 1) = "/" Then
                                 sinifistem2.Add(sinifistem.Item(a).Substring(0, 1))
                             Else
                                 sinifistem2.Add(sinifistem.Item(a).Substring(0, 2))
@@ -1235,7 +1235,7 @@ Public Class raporlamak
                         Dim buyukta As Boolean = False
                         Dim yenisinif As String = ""
                         If sinifistem.Item(a).Substring(0, 1) = "1" Then
-                            If sinifistem.Item(a).Substring(1, 2) = "/" Then
+                            If sinifistem.Item(a).Substring(1, 1) = "/" Then
                                 yenisinif = sinifistem.Item(a).Substring(0, 1)
                             Else
                                 yenisinif = sinifistem.Item(a).Substring(0, 2)
@@ -1310,7 +1310,7 @@ Public Class raporlamak
             While okuma.Read
                 Dim duzey As String = ""
                 If okuma.Item(1).ToString.Substring(0, 1) = "1" Then
-                    If okuma.Item(1).ToString.Substring(1, 2) = "/" Then
+                    If okuma.Item(1).ToString.Substring(1, 1) = "/" Then
                         duzey = okuma.Item(1).ToString.Substring(0, 1)
                     Else
                         duzey = okuma.Item(1).ToString.Substring(0, 2)
@@ -1343,7 +1343,7 @@ Public Class raporlamak
             While okuma.Read
                 Dim duzey As String = ""
                 If okuma.Item(1).ToString.Substring(0, 1) = "1" Then
-                    If okuma.Item(1).ToString.Substring(1, 2) = "/" Then
+                    If okuma.Item(1).ToString.Substring(1, 1) = "/" Then
                         duzey = okuma.Item(1).ToString.Substring(0, 1)
                     Else
                         duzey = okuma.Item(1).ToString.Substring(0, 2)
@@ -1705,7 +1705,7 @@ Public Class raporlamak
                 For a = 0 To sinifistem.Count - 1
                     If sinifistem2.Count = 0 Then
                         If sinifistem.Item(a).Substring(0, 1) = "1" Then
-                            If sinifistem.Item(a).Substring(1, 2) = "/" Then
+                            If sinifistem.Item(a).Substring(1, 1) = "/" Then
                                 sinifistem2.Add(sinifistem.Item(a).Substring(0, 1))
                             Else
                                 sinifistem2.Add(sinifistem.Item(a).Substring(0, 2))
@@ -1718,7 +1718,7 @@ Public Class raporlamak
                         Dim buyukta As Boolean = False
                         Dim yenisinif As String = ""
                         If sinifistem.Item(a).Substring(0, 1) = "1" Then
-                            If sinifistem.Item(a).Substring(1, 2) = "/" Then
+                            If sinifistem.Item(a).Substring(1, 1) = "/" Then
                                 yenisinif = sinifistem.Item(a).Substring(0, 1)
                             Else
                                 yenisinif = sinifistem.Item(a).Substring(0, 2)
