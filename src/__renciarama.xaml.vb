@@ -10,24 +10,6 @@ Imports System.Windows.Threading
 Partial Public Class ogrenciarama
     Inherits System.Windows.Window
 
-    Friend WithEvents ogrencino As System.Windows.Controls.TextBox
-    Friend WithEvents ogrenciadi As System.Windows.Controls.TextBox
-    Friend WithEvents DateTimePicker1 As System.Windows.Controls.DatePicker
-    Friend WithEvents DataGridView2 As System.Windows.Controls.DataGrid
-    Friend WithEvents sinavbasligi As System.Windows.Controls.Label
-    Friend WithEvents ogrencilabel As System.Windows.Controls.Label
-    Friend WithEvents siralabel As System.Windows.Controls.Label
-    Friend WithEvents yuzdeliklabel As System.Windows.Controls.Label
-    Friend WithEvents DateTimePicker2 As System.Windows.Controls.DatePicker
-    Friend WithEvents turkceort As System.Windows.Controls.Label
-    Friend WithEvents sosort As System.Windows.Controls.Label
-    Friend WithEvents dinort As System.Windows.Controls.Label
-    Friend WithEvents ingort As System.Windows.Controls.Label
-    Friend WithEvents matort As System.Windows.Controls.Label
-    Friend WithEvents fenort As System.Windows.Controls.Label
-    Friend WithEvents genelort As System.Windows.Controls.Label
-    Friend WithEvents ortalamapuan As System.Windows.Controls.Label
-
     Private komut As OleDbCommand
 
     Private Sub ara2()
