@@ -12,17 +12,12 @@ End Enum
 
 Public Class Application
     Friend kitaplar As New List(Of Workbook)
-    Private gorunur As Boolean
 
     Public ReadOnly Property Workbooks As New Workbooks(Me)
     Public Property ActiveWorkbook As Workbook
 
-    Public Property Visible As Boolean
-        Get
-            Return gorunur
-        End Get
+    Public WriteOnly Property Visible As Boolean
         Set(value As Boolean)
-            gorunur = value
             If value Then
                 For Each kitap In kitaplar
                     kitap.xl.Save()
@@ -100,10 +95,7 @@ Public Class Worksheet
         Me.sayfa = sayfa
     End Sub
 
-    Public Property Name As String
-        Get
-            Return sayfa.Name
-        End Get
+    Public WriteOnly Property Name As String
         Set(value As String)
             sayfa.Name = value
         End Set
@@ -129,16 +121,7 @@ Public Class Worksheet
         End Set
     End Property
 
-    Public Property Visible As XlSheetVisibility
-        Get
-            Select Case sayfa.Visibility
-                Case XLWorksheetVisibility.Hidden
-                    Return XlSheetVisibility.xlSheetHidden
-                Case XLWorksheetVisibility.VeryHidden
-                    Return XlSheetVisibility.xlSheetVeryHidden
-            End Select
-            Return XlSheetVisibility.xlSheetVisible
-        End Get
+    Public WriteOnly Property Visible As XlSheetVisibility
         Set(value As XlSheetVisibility)
             Select Case value
                 Case XlSheetVisibility.xlSheetHidden
