@@ -1,7 +1,7 @@
 ' Stand-in for Excel's interop library (Microsoft.Office.Interop.Excel), not Excel itself. It has
 ' only the members the program calls, and works on the real .xlsx files through ClosedXML.
 ' Setting Application.Visible to True, where Excel would show its workbooks, saves each workbook
-' it holds to the file it was opened from.
+' it holds to the file it was opened from and lets go of it.
 Imports ClosedXML.Excel
 
 Public Enum XlSheetVisibility
@@ -22,6 +22,7 @@ Public Class Application
                 For Each kitap In kitaplar
                     kitap.xl.Save()
                 Next
+                kitaplar.Clear()
             End If
         End Set
     End Property
@@ -136,7 +137,8 @@ Public Class Worksheet
 
     ''' <summary>
     ''' Puts a copy of this sheet right before Before or right after After, in that sheet's
-    ''' workbook, names it as Excel does ("Sayfa1 (2)") and makes that workbook the active one.
+    ''' workbook, names it as Excel does ("Sayfa1 (2)") and makes it the active sheet and that
+    ''' workbook the active one.
     ''' </summary>
     Public Sub Copy(Optional Before As Object = Nothing, Optional After As Object = Nothing)
         Dim hedef As Worksheet = If(TryCast(After, Worksheet), TryCast(Before, Worksheet))
@@ -148,7 +150,9 @@ Public Class Worksheet
             yeniad = Left(sayfa.Name, 31 - ek.Length) & ek
             n += 1
         Loop While hedef.kitap.xl.Worksheets.Contains(yeniad)
-        sayfa.CopyTo(hedef.kitap.xl, yeniad).Position = sira
+        Dim kopya As IXLWorksheet = sayfa.CopyTo(hedef.kitap.xl, yeniad)
+        kopya.Position = sira
+        kopya.SetTabActive()
         hedef.kitap.uygulama.ActiveWorkbook = hedef.kitap
     End Sub
 End Class
