@@ -49,8 +49,11 @@ Partial Public Class ogrenciarama
         oku = komut.ExecuteReader
         Do While oku.Read()
 
-            ' Only numarasi is kept. The ORDER BY sets the order in which students are processed.
-            okuldakiogrencinumaralari.Add(oku(1).ToString())
+            ' Only numarasi is kept, once, since Timer3_Tick matches depo rows on the number alone.
+            ' The ORDER BY sets the order in which students are processed.
+            If Not okuldakiogrencinumaralari.Contains(oku(1).ToString()) Then
+                okuldakiogrencinumaralari.Add(oku(1).ToString())
+            End If
         Loop
         ' Closing the shared connection lets the next handler open it again; the reader is not
         ' used after this point.
@@ -62,17 +65,21 @@ Partial Public Class ogrenciarama
             Try
                 ' The working copy is deleted and copied again from the template, so each run
                 ' starts from an unchanged workbook. CopyFile without overwrite throws if the
-                ' target already exists.
+                ' target already exists, and a failure here stops the export.
                 If My.Computer.FileSystem.FileExists(geneldegiskenler.yol & "/veriler\myexcel.xlsx") = True Then
                     My.Computer.FileSystem.DeleteFile(geneldegiskenler.yol & "/veriler\myexcel.xlsx")
                 End If
                 My.Computer.FileSystem.CopyFile(geneldegiskenler.yol & "/veriler\ogrencisinavbilgileri.xlsx", geneldegiskenler.yol & "/veriler\myexcel.xlsx")
 
             Catch ex As Exception
-
+                MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                Exit Sub
             End Try
 
 
+            If xluygulama Is Nothing Then
+                xluygulama = New Excel.Application
+            End If
             xlkitap = xluygulama.Workbooks.Open(geneldegiskenler.yol & "/veriler\myexcel.xlsx")
             xlsayfa = xlkitap.Sheets("Sayfa1")
 
@@ -113,8 +120,8 @@ Partial Public Class ogrenciarama
         Dim secilenokulinindexi = kurumkodu.SelectedIndex
         ' The last combo item is the all-schools entry, which has no class list. Every other index
         ' must line up with geneldegiskenler.kurumlarliste.
+        sinifsec.Items.Clear()
         If Not secilenokulinindexi = kurumkodu.Items.Count - 1 Then
-            sinifsec.Items.Clear()
             Dim vt, kom As String
             Dim oku As OleDbDataReader
 
@@ -138,7 +145,8 @@ Partial Public Class ogrenciarama
 #Region "butonlar"
     Private Sub Button2_Click(sender As Object, e As RoutedEventArgs)
 
-        If kurumkodu.Text = "" Then
+        ' This export covers one school, so the all-schools entry is refused like an empty choice.
+        If kurumkodu.Text = "" Or kurumkodu.Text = "TÜM KURUMLARDA SORGULA" Then
 
             MsgBox("Kurum kodunun seçilmesi zorunludur.")
             Exit Sub
@@ -171,8 +179,12 @@ Partial Public Class ogrenciarama
                 My.Computer.FileSystem.CopyFile(geneldegiskenler.yol & "/veriler\ogrencisinavbilgileri1.xlsx", geneldegiskenler.yol & "/veriler\myexcel1.xlsx")
 
             Catch ex As Exception
-
+                MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                Exit Sub
             End Try
+            If xluygulama Is Nothing Then
+                xluygulama = New Excel.Application
+            End If
             xlkitap = xluygulama.Workbooks.Open(geneldegiskenler.yol & "/veriler\myexcel1.xlsx")
             xlsayfa = xlkitap.Sheets("Sayfa1")
 
@@ -206,6 +218,8 @@ Partial Public Class ogrenciarama
         ' default program for .jpg files.
         resim.Save(geneldegiskenler.yol & "/Form1.jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
 
+        screenGraph.Dispose()
+        resim.Dispose()
         Process.Start(geneldegiskenler.yol & "/Form1.jpg")
 
     End Sub
@@ -245,10 +259,14 @@ Partial Public Class ogrenciarama
                 My.Computer.FileSystem.CopyFile(geneldegiskenler.yol & "/veriler\ogrencisinavbilgileri.xlsx", geneldegiskenler.yol & "/veriler\myexcel.xlsx")
 
             Catch ex As Exception
-
+                MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                Exit Sub
             End Try
 
 
+            If xluygulama Is Nothing Then
+                xluygulama = New Excel.Application
+            End If
             xlkitap = xluygulama.Workbooks.Open(geneldegiskenler.yol & "/veriler\myexcel.xlsx")
             xlsayfa = xlkitap.Sheets("Sayfa1")
 

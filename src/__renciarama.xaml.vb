@@ -265,9 +265,9 @@ Partial Public Class ogrenciarama
 
             Dim secilen As Integer = DataGridView1.SelectedIndex
 
-            sinavbasligi.Content = basla.geneldegiskenler.veritablosuogrenciarama.Rows(secilen)(0).ToString
-            Dim ogrno As String = basla.geneldegiskenler.veritablosuogrenciarama.Rows(secilen)(4).ToString
-            ogrencilabel.Content = basla.geneldegiskenler.veritablosuogrenciarama.Rows(secilen)(5).ToString + "  SIRALAMASI :"
+            sinavbasligi.Content = basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(secilen)(0).ToString
+            Dim ogrno As String = basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(secilen)(4).ToString
+            ogrencilabel.Content = basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(secilen)(5).ToString + "  SIRALAMASI :"
 
             basla.geneldegiskenler.veritablosuogrencisiralama.Rows.Clear()
 
@@ -282,7 +282,7 @@ Partial Public Class ogrenciarama
             While sonuc.Read
                 ' The ranking takes every row whose exam title equals the selected one, ignoring
                 ' case, across all institutions, not only the selected student's.
-                If sonuc(0).ToString.ToUpper = basla.geneldegiskenler.veritablosuogrenciarama.Rows(secilen)(0).ToString.ToUpper Then
+                If sonuc(0).ToString.ToUpper = basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(secilen)(0).ToString.ToUpper Then
                     Dim ogrncler As New ogrenci
                     ogrncler.isim = sonuc(5).ToString.ToUpper
                     ogrncler.numara = sonuc(4).ToString.ToUpper
@@ -328,7 +328,7 @@ Partial Public Class ogrenciarama
                 basla.geneldegiskenler.veritablosuogrencisiralama.Rows.Add(i + 1, sonuclar(i).isim, sonuclar(i).puan.ToString, sonuclar(i).numara, sonuclar(i).kurumkodu, sonuclar(i).kurum, kisalt(sonuclar(i).turkce), kisalt(sonuclar(i).sosyal), kisalt(sonuclar(i).din), kisalt(sonuclar(i).ingilizce), kisalt(sonuclar(i).matematik), kisalt(sonuclar(i).fen))
                 ' The row is matched on both institution code and student number, so the same
                 ' number at another institution is not taken as the selected student.
-                If sonuclar(i).kurumkodu = basla.geneldegiskenler.veritablosuogrenciarama.Rows(secilen)(3).ToString Then
+                If sonuclar(i).kurumkodu = basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(secilen)(3).ToString Then
                     If sonuclar(i).numara = ogrno Then
                         siralabel.Content = (i + 1).ToString
                     End If
@@ -343,6 +343,9 @@ Partial Public Class ogrenciarama
 
         Catch ex As Exception
 
+        Finally
+            ' The shared connection is closed even when reading fails, so later searches can open it.
+            basla.geneldegiskenler.baglanti.Close()
         End Try
     End Sub
 
@@ -453,17 +456,22 @@ Partial Public Class ogrenciarama
 
             Try
                 Dim hatahatase As Boolean
-                ' Each export overwrites the previous copy of the template. Errors while deleting
-                ' or copying are swallowed, so Open below may find an old file or none.
+                ' Each export overwrites the previous copy of the template. When deleting or
+                ' copying fails, the export stops before Open and the window is enabled again.
                 hatahatase = My.Computer.FileSystem.FileExists(basla.geneldegiskenler.yol + "/veriler\myexcel.xlsx")
                 If hatahatase = True Then
                     My.Computer.FileSystem.DeleteFile(basla.geneldegiskenler.yol + "/veriler\myexcel.xlsx")
                 End If
                 My.Computer.FileSystem.CopyFile(basla.geneldegiskenler.yol + "/veriler\ogrencisinavbilgileri.xlsx", basla.geneldegiskenler.yol + "/veriler\myexcel.xlsx")
             Catch ex As Exception
-
+                MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                Me.IsEnabled = True
+                Exit Sub
             End Try
 
+            If xluygulama Is Nothing Then
+                xluygulama = New Excel.Application
+            End If
             xlkitap = xluygulama.Workbooks.Open(basla.geneldegiskenler.yol + "/veriler\myexcel.xlsx")
             xlsayfa = xlkitap.Sheets("Sayfa1")
             xlsayfa.Cells(2, 2) = basla.geneldegiskenler.veritablosuogrenciarama.Rows(0)(5).ToString
@@ -537,10 +545,15 @@ Partial Public Class ogrenciarama
                 End If
                 My.Computer.FileSystem.CopyFile(basla.geneldegiskenler.yol + "/veriler\ogrencisinavbilgileri1.xlsx", basla.geneldegiskenler.yol + "/veriler\myexcel1.xlsx")
             Catch ex As Exception
-
+                MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                Me.IsEnabled = True
+                Exit Sub
             End Try
 
 
+            If xluygulama Is Nothing Then
+                xluygulama = New Excel.Application
+            End If
             xlkitap = xluygulama.Workbooks.Open(basla.geneldegiskenler.yol + "/veriler\myexcel1.xlsx")
             xlsayfa = xlkitap.Sheets("Sayfa1")
             xlsayfa.Cells(2, 2) = basla.geneldegiskenler.veritablosuogrenciarama.Rows(0)(5).ToString

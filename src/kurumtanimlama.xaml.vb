@@ -83,8 +83,11 @@ Public Class kurumtanimlama
                 ' code, then name.
                 veriekle1.Parameters.AddWithValue("?", kurumkodu.Text.ToUpper)
                 veriekle1.Parameters.AddWithValue("?", okuladi.Text.ToUpper)
-                veriekle1.ExecuteNonQuery()
-                geneldegiskenler.baglanti.Close()
+                Try
+                    veriekle1.ExecuteNonQuery()
+                Finally
+                    geneldegiskenler.baglanti.Close()
+                End Try
                 ' Reload so the grid and kurumlarliste include the new row.
                 listeyidoldur()
             End If
@@ -102,12 +105,12 @@ Public Class kurumtanimlama
         Else
             Dim silsorgu As String
             Dim msx As MsgBoxResult
-            msx = MsgBox(geneldegiskenler.veritablosukuruntanimlana.Rows(i)(0).ToString + Chr(13) + geneldegiskenler.veritablosukuruntanimlana.Rows(i)(1).ToString + Chr(13) + Chr(13) + "Yukarıdaki okulu silmek istediğinizden emin misin?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
+            msx = MsgBox(geneldegiskenler.veritablosukuruntanimlana.DefaultView(i)(0).ToString + Chr(13) + geneldegiskenler.veritablosukuruntanimlana.DefaultView(i)(1).ToString + Chr(13) + Chr(13) + "Yukarıdaki okulu silmek istediğinizden emin misin?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
             If msx = MsgBoxResult.Yes Then
                 silsorgu = "DELETE FROM kurumlar WHERE kod=? "
                 Dim komutsil As New OleDbCommand(silsorgu, geneldegiskenler.baglanti)
                 ' Deletes every row whose code equals the selected one.
-                komutsil.Parameters.AddWithValue("?", geneldegiskenler.veritablosukuruntanimlana.Rows(i)(0).ToString)
+                komutsil.Parameters.AddWithValue("?", geneldegiskenler.veritablosukuruntanimlana.DefaultView(i)(0).ToString)
                 geneldegiskenler.baglanti.Open()
                 komutsil.ExecuteNonQuery()
                 geneldegiskenler.baglanti.Close()

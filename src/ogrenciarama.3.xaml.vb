@@ -43,20 +43,62 @@ Partial Public Class ogrenciarama
                 Dim veri As String = "select * from depo"
                 komut = New OleDbCommand(veri, basla.geneldegiskenler.baglanti)
                 basla.geneldegiskenler.baglanti.Open()
-                Dim oku As OleDbDataReader = komut.ExecuteReader()
-                While oku.Read()
-                    If zaman(CStr(oku(1))) >= ilktarih And zaman(CStr(oku(1))) <= sontarih Then
-                        If ogrenciadi.Text.Length <= oku(5).ToString.Length Then
-                            ' The typed prefix is upper-cased but column 5 is compared as stored,
-                            ' so only names stored in upper case can match. ToUpper follows the
-                            ' current culture, which decides how i and ı map. The length check
-                            ' above keeps Substring inside column 5.
-                            If basla.geneldegiskenler.kurumlarliste(kurumindisi).kurumkodu = oku(3).ToString And ogrenciadi.Text.ToUpper = oku(5).ToString.Substring(0, ogrenciadi.Text.Length) Then
+                Try
+                    Dim oku As OleDbDataReader = komut.ExecuteReader()
+                    While oku.Read()
+                        If zaman(CStr(oku(1))) >= ilktarih And zaman(CStr(oku(1))) <= sontarih Then
+                            If ogrenciadi.Text.Length <= oku(5).ToString.Length Then
+                                ' The typed prefix is upper-cased but column 5 is compared as stored,
+                                ' so only names stored in upper case can match. ToUpper follows the
+                                ' current culture, which decides how i and ı map. The length check
+                                ' above keeps Substring inside column 5.
+                                If basla.geneldegiskenler.kurumlarliste(kurumindisi).kurumkodu = oku(3).ToString And ogrenciadi.Text.ToUpper = oku(5).ToString.Substring(0, ogrenciadi.Text.Length) Then
+                                    Dim zorunlusonuc As New satir
+                                    For sayi As Integer = 0 To 33
+                                        ' Subject nets (columns 9 to 27, every third) are kept to 5
+                                        ' characters and the total in column 28 to 7. The averages
+                                        ' below pass the same lengths, 5 and 7.
+                                        If sayi = 9 Or sayi = 12 Or sayi = 15 Or sayi = 18 Or sayi = 21 Or sayi = 24 Or sayi = 27 Then
+                                            If oku(sayi).ToString.Length > 5 Then
+                                                zorunlusonuc.veri(sayi) = oku(sayi).ToString.Substring(0, 5).ToUpper
+                                            Else
+                                                zorunlusonuc.veri(sayi) = oku(sayi).ToString.ToUpper
+                                            End If
+                                        Else
+                                            If sayi = 28 Then
+                                                If oku(sayi).ToString.Length > 7 Then
+                                                    zorunlusonuc.veri(sayi) = oku(sayi).ToString.Substring(0, 7).ToUpper
+                                                Else
+                                                    zorunlusonuc.veri(sayi) = oku(sayi).ToString.ToUpper
+                                                End If
+                                            Else
+                                                zorunlusonuc.veri(sayi) = oku(sayi).ToString.ToUpper
+                                            End If
+                                        End If
+                                    Next
+                                    zorunluliste.Add(zorunlusonuc)
+                                End If
+                            End If
+                        End If
+                    End While
+                Finally
+                    ' Closes the shared connection, even when reading fails, so that the next
+                    ' search can Open it again.
+                    basla.geneldegiskenler.baglanti.Close()
+                End Try
+            Else
+                Dim veri As String = "select * from depo"
+                komut = New OleDbCommand(veri, basla.geneldegiskenler.baglanti)
+                basla.geneldegiskenler.baglanti.Open()
+                Try
+                    Dim oku As OleDbDataReader = komut.ExecuteReader()
+                    While oku.Read()
+                        If zaman(CStr(oku(1))) >= ilktarih And zaman(CStr(oku(1))) <= sontarih Then
+                            ' The student number must match column 4 exactly. Only the typed text is
+                            ' upper-cased.
+                            If basla.geneldegiskenler.kurumlarliste(kurumindisi).kurumkodu = oku(3).ToString And ogrencino.Text.ToUpper = oku(4).ToString Then
                                 Dim zorunlusonuc As New satir
                                 For sayi As Integer = 0 To 33
-                                    ' Subject nets (columns 9 to 27, every third) are kept to 5
-                                    ' characters and the total in column 28 to 7. The averages
-                                    ' below pass the same lengths, 5 and 7.
                                     If sayi = 9 Or sayi = 12 Or sayi = 15 Or sayi = 18 Or sayi = 21 Or sayi = 24 Or sayi = 27 Then
                                         If oku(sayi).ToString.Length > 5 Then
                                             zorunlusonuc.veri(sayi) = oku(sayi).ToString.Substring(0, 5).ToUpper
@@ -78,45 +120,10 @@ Partial Public Class ogrenciarama
                                 zorunluliste.Add(zorunlusonuc)
                             End If
                         End If
-                    End If
-                End While
-                ' Closes the shared connection so that the next search can Open it again.
-                basla.geneldegiskenler.baglanti.Close()
-            Else
-                Dim veri As String = "select * from depo"
-                komut = New OleDbCommand(veri, basla.geneldegiskenler.baglanti)
-                basla.geneldegiskenler.baglanti.Open()
-                Dim oku As OleDbDataReader = komut.ExecuteReader()
-                While oku.Read()
-                    If zaman(CStr(oku(1))) >= ilktarih And zaman(CStr(oku(1))) <= sontarih Then
-                        ' The student number must match column 4 exactly. Only the typed text is
-                        ' upper-cased.
-                        If basla.geneldegiskenler.kurumlarliste(kurumindisi).kurumkodu = oku(3).ToString And ogrencino.Text.ToUpper = oku(4).ToString Then
-                            Dim zorunlusonuc As New satir
-                            For sayi As Integer = 0 To 33
-                                If sayi = 9 Or sayi = 12 Or sayi = 15 Or sayi = 18 Or sayi = 21 Or sayi = 24 Or sayi = 27 Then
-                                    If oku(sayi).ToString.Length > 5 Then
-                                        zorunlusonuc.veri(sayi) = oku(sayi).ToString.Substring(0, 5).ToUpper
-                                    Else
-                                        zorunlusonuc.veri(sayi) = oku(sayi).ToString.ToUpper
-                                    End If
-                                Else
-                                    If sayi = 28 Then
-                                        If oku(sayi).ToString.Length > 7 Then
-                                            zorunlusonuc.veri(sayi) = oku(sayi).ToString.Substring(0, 7).ToUpper
-                                        Else
-                                            zorunlusonuc.veri(sayi) = oku(sayi).ToString.ToUpper
-                                        End If
-                                    Else
-                                        zorunlusonuc.veri(sayi) = oku(sayi).ToString.ToUpper
-                                    End If
-                                End If
-                            Next
-                            zorunluliste.Add(zorunlusonuc)
-                        End If
-                    End If
-                End While
-                basla.geneldegiskenler.baglanti.Close()
+                    End While
+                Finally
+                    basla.geneldegiskenler.baglanti.Close()
+                End Try
             End If
 
             ' Exchange sort on column 1, earliest first. Rows with equal dates may change their

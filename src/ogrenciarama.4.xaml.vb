@@ -20,23 +20,26 @@ Partial Public Class ogrenciarama
         komut = New OleDbCommand(sql, basla.geneldegiskenler.baglanti)
         ' Open throws if the shared connection is already open, so it must be closed on entry.
         basla.geneldegiskenler.baglanti.Open()
-        Dim okuyucu As OleDbDataReader = komut.ExecuteReader
-        While okuyucu.Read
-            ' The whole ogrenciler table is read and filtered here. Column 0 is matched against
-            ' the school code and column 1 against the class; column 2 is the student number. The
-            ' combo's SelectedIndex picks from kurumlarliste, so the combo must list schools in
-            ' that list's order.
-            If okuyucu.Item(0).ToString = basla.geneldegiskenler.kurumlarliste(okul).kurumkodu And okuyucu.Item(1).ToString = sinifsec.Text Then
-                okuldakiogrencinumaralari.Add(okuyucu.Item(2).ToString)
-            End If
-        End While
-        basla.geneldegiskenler.baglanti.Close()
+        Try
+            Dim okuyucu As OleDbDataReader = komut.ExecuteReader
+            While okuyucu.Read
+                ' The whole ogrenciler table is read and filtered here. Column 0 is matched against
+                ' the school code and column 1 against the class; column 2 is the student number. The
+                ' combo's SelectedIndex picks from kurumlarliste, so the combo must list schools in
+                ' that list's order.
+                If okuyucu.Item(0).ToString = basla.geneldegiskenler.kurumlarliste(okul).kurumkodu And okuyucu.Item(1).ToString = sinifsec.Text Then
+                    okuldakiogrencinumaralari.Add(okuyucu.Item(2).ToString)
+                End If
+            End While
+        Finally
+            basla.geneldegiskenler.baglanti.Close()
+        End Try
         If okuldakiogrencinumaralari.Count > 0 Then
             Try
                 ' The template is copied to myexcel1.xlsx so the export never writes into
                 ' ogrencisinavbilgileri1.xlsx. The old copy is deleted first because CopyFile
-                ' without overwrite fails on an existing target. Any error in these steps is
-                ' ignored. Windows accepts the mixed / and \ separators.
+                ' without overwrite fails on an existing target. An error in these steps stops
+                ' the export. Windows accepts the mixed / and \ separators.
                 If My.Computer.FileSystem.FileExists(basla.geneldegiskenler.yol & "/veriler\myexcel1.xlsx") Then
                     My.Computer.FileSystem.DeleteFile(basla.geneldegiskenler.yol & "/veriler\myexcel1.xlsx")
                 End If
@@ -44,7 +47,12 @@ Partial Public Class ogrenciarama
                 My.Computer.FileSystem.CopyFile(basla.geneldegiskenler.yol & "/veriler\ogrencisinavbilgileri1.xlsx",
                                         basla.geneldegiskenler.yol & "/veriler\myexcel1.xlsx")
             Catch ex As Exception
+                MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                Exit Sub
             End Try
+            If xluygulama Is Nothing Then
+                xluygulama = New Excel.Application
+            End If
             xlkitap = xluygulama.Workbooks.Open(basla.geneldegiskenler.yol & "/veriler\myexcel1.xlsx")
             ' The template must contain a sheet named Sayfa1.
             xlsayfa = xlkitap.Sheets("Sayfa1")
@@ -88,6 +96,10 @@ Partial Public Class ogrenciarama
             altbosluk = 50
             satiraraligi = 15
             Dim Secili As Integer = DataGridView1.SelectedIndex
+            If Secili < 0 Then
+                MsgBox("Lütfen yazdırılacak bir satır seçiniz.", MsgBoxStyle.Information, "UYARI")
+                Exit Sub
+            End If
             Dim dokuman As New Printing.PrintDocument
             ' Landscape is needed because the table reaches x 1140, more than eleven inches
             ' across.
@@ -97,16 +109,15 @@ Partial Public Class ogrenciarama
             yazicidlg.Document = dokuman
             If yazicidlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                 ' The student's name (item 5) becomes the print job name.
-                yazicidlg.Document.DocumentName = basla.geneldegiskenler.veritablosuogrenciarama.Rows(Secili).Item(5).ToString
+                yazicidlg.Document.DocumentName = basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(Secili).Item(5).ToString
                 dokuman.Print()
             End If
         End If
 
     End Sub
     Private Sub dokuman_PrintPage(sender As Object, ev As Printing.PrintPageEventArgs)
-        ' Rows(Secili) indexes the table by the grid's selected position. The grid must list
-        ' veritablosuogrenciarama rows in the same order, and a row must be selected; with none,
-        ' SelectedIndex is -1.
+        ' DefaultView(Secili) takes the row at the grid's selected position, in the grid's sort
+        ' order. The print buttons only print once a row is selected.
         Dim Secili As Integer = DataGridView1.SelectedIndex
         Dim genislik As Double = ev.PageSettings.PrintableArea.Width
         ' Not a page count: it is the table's row count plus the two header rows (5 and 6).
@@ -121,21 +132,21 @@ Partial Public Class ogrenciarama
         ' before the table.
         ev.Graphics.DrawString("ADI SOYADI: ", Printfont2,
                                Brushes.Black, solbosluk, ustbosluk + satiraraligi * 0)
-        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.Rows(Secili).Item(5).ToString, Printfont2,
+        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(Secili).Item(5).ToString, Printfont2,
                                Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 0)
         ev.Graphics.DrawString("NUMARASI: ", Printfont2,
                                Brushes.Black, solbosluk, ustbosluk + satiraraligi * 1)
-        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.Rows(Secili).Item(4).ToString, Printfont2,
+        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(Secili).Item(4).ToString, Printfont2,
                                Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 1)
 
         ev.Graphics.DrawString("SINIFI: ", Printfont2,
                                Brushes.Black, solbosluk, ustbosluk + satiraraligi * 2)
-        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.Rows(Secili).Item(6).ToString, Printfont2,
+        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(Secili).Item(6).ToString, Printfont2,
                                Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 2)
 
         ev.Graphics.DrawString("OKULU: ", Printfont2,
                                Brushes.Black, solbosluk, ustbosluk + satiraraligi * 3)
-        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.Rows(Secili).Item(3).ToString, Printfont2,
+        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(Secili).Item(3).ToString, Printfont2,
                                Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 3)
 
         ev.Graphics.DrawString("TÜRKÇE", Printfont2,
@@ -320,6 +331,9 @@ Partial Public Class ogrenciarama
         ev.Graphics.DrawLine(patern, solbosluk + 890 + 82, ustbosluk + satiraraligi * 6, solbosluk + 890 + 82, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
         ev.Graphics.DrawLine(patern, solbosluk + 890 + 123, ustbosluk + satiraraligi * 6, solbosluk + 890 + 123, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
         ev.Graphics.DrawLine(patern, solbosluk + 890 + 174, ustbosluk + satiraraligi * 6, solbosluk + 890 + 174, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
+        Printfont.Dispose()
+        Printfont2.Dispose()
+        patern.Dispose()
     End Sub
     ''' <summary>
     ''' Same setup as tekyazdir_Click; only the page handler differs.
@@ -332,13 +346,17 @@ Partial Public Class ogrenciarama
             altbosluk = 50
             satiraraligi = 15
             Dim Secili As Integer = DataGridView1.SelectedIndex
+            If Secili < 0 Then
+                MsgBox("Lütfen yazdırılacak bir satır seçiniz.", MsgBoxStyle.Information, "UYARI")
+                Exit Sub
+            End If
             Dim dokuman As New Printing.PrintDocument
             dokuman.DefaultPageSettings.Landscape = True
             AddHandler dokuman.PrintPage, AddressOf dokuman2_PrintPage
             Dim yazicidlg As New System.Windows.Forms.PrintDialog
             yazicidlg.Document = dokuman
             If yazicidlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-                yazicidlg.Document.DocumentName = basla.geneldegiskenler.veritablosuogrenciarama.Rows(Secili).Item(5).ToString
+                yazicidlg.Document.DocumentName = basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(Secili).Item(5).ToString
                 dokuman.Print()
             End If
         End If

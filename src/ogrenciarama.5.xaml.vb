@@ -7,9 +7,8 @@ Partial Public Class ogrenciarama
     ''' in the headings, the data loop and the rules must therefore change together.
     ''' </summary>
     Private Sub dokuman2_PrintPage(sender As Object, ev As System.Drawing.Printing.PrintPageEventArgs)
-        ' The header reads the table row at the grid's selected index, so the grid must list rows
-        ' in the table's order and a row must be selected. With no selection this is -1, and
-        ' Rows(-1) throws before anything is drawn.
+        ' The header reads the view row at the grid's selected index, in the grid's sort order.
+        ' tekyazdirgrafikli_Click only prints once a row is selected.
         Dim bak As Integer = DataGridView1.SelectedIndex
         Dim font1 As System.Drawing.Font
         Dim font2 As System.Drawing.Font
@@ -26,16 +25,16 @@ Partial Public Class ogrenciarama
         ' Header rows 0 to 3 hold the student details. Each has its label at solbosluk and its
         ' value from the selected row 70 further right.
         ev.Graphics.DrawString("ADI SOYADI: ", font2, System.Drawing.Brushes.Black, solbosluk, ustbosluk + satiraraligi * 0)
-        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.Rows(bak)(5).ToString, font2, System.Drawing.Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 0)
+        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(bak)(5).ToString, font2, System.Drawing.Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 0)
 
         ev.Graphics.DrawString("NUMARASI: ", font2, System.Drawing.Brushes.Black, solbosluk, ustbosluk + satiraraligi * 1)
-        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.Rows(bak)(4).ToString, font2, System.Drawing.Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 1)
+        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(bak)(4).ToString, font2, System.Drawing.Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 1)
 
         ev.Graphics.DrawString("SINIFI: ", font2, System.Drawing.Brushes.Black, solbosluk, ustbosluk + satiraraligi * 2)
-        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.Rows(bak)(6).ToString, font2, System.Drawing.Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 2)
+        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(bak)(6).ToString, font2, System.Drawing.Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 2)
 
         ev.Graphics.DrawString("OKULU: ", font2, System.Drawing.Brushes.Black, solbosluk, ustbosluk + satiraraligi * 3)
-        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.Rows(bak)(3).ToString, font2, System.Drawing.Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 3)
+        ev.Graphics.DrawString(basla.geneldegiskenler.veritablosuogrenciarama.DefaultView(bak)(3).ToString, font2, System.Drawing.Brushes.Black, solbosluk + 70, ustbosluk + satiraraligi * 3)
 
 
         ' Row 4 is left blank as a gap between the student details and the table. Titles sit 0.5
@@ -162,6 +161,8 @@ Partial Public Class ogrenciarama
         ev.Graphics.DrawLine(cizgi, (solbosluk + 890 + 82), (ustbosluk + satiraraligi * 6), (solbosluk + 890 + 82), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
         ev.Graphics.DrawLine(cizgi, (solbosluk + 890 + 123), (ustbosluk + satiraraligi * 6), (solbosluk + 890 + 123), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
         ev.Graphics.DrawLine(cizgi, (solbosluk + 890 + 174), (ustbosluk + satiraraligi * 6), (solbosluk + 890 + 174), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-
+        font1.Dispose()
+        font2.Dispose()
+        cizgi.Dispose()
     End Sub
 End Class

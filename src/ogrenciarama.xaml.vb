@@ -15,11 +15,10 @@ Partial Public Class ogrenciarama
     Dim Timer3 As DispatcherTimer
     Dim barartisi As Double = 0
     ''' <summary>
-    ''' This initializer runs when the window is constructed, before InitializeComponent, so every
-    ''' new window starts its own Excel instance through COM interop. If Excel cannot be started on
-    ''' the machine, the constructor itself throws and the window is never shown.
+    ''' Each window starts its own Excel instance through COM interop with its first export, so a
+    ''' window closed without one starts none.
     ''' </summary>
-    Dim xluygulama As Excel.Application = New Excel.Application
+    Dim xluygulama As Excel.Application
     ''' <summary>
     ''' Created at construction, so this list starts empty rather than Nothing and can be added to
     ''' without a null check.
@@ -35,9 +34,9 @@ Partial Public Class ogrenciarama
     Dim satiraraligi As Integer
 
     ''' <summary>
-    ''' Field initializers such as the Excel application and the student-number list have already
-    ''' run when this body starts. Until InitializeComponent returns, every Friend WithEvents
-    ''' control field is Nothing, so nothing may touch the controls before this call.
+    ''' Field initializers such as the student-number list have already run when this body starts.
+    ''' Until InitializeComponent returns, every Friend WithEvents control field is Nothing, so
+    ''' nothing may touch the controls before this call.
     ''' </summary>
     Public Sub New()
         InitializeComponent()

@@ -60,8 +60,8 @@ Public Class ogrenciyukleme
 
     End Sub
     Private Sub kurumsil_Click(sender As Object, e As RoutedEventArgs) Handles kurumsil.Click
-        ' The grid's selected index is used directly as the row index into the table; -1 means
-        ' nothing is selected.
+        ' The grid's selected index is used as the row index into the table's view, which the
+        ' grid sorts; -1 means nothing is selected.
         Dim satir As Integer = Me.DataGridView1.SelectedIndex
         If satir < 0 Or satir >= basla.geneldegiskenler.veritablosuogrenciyukleme.Rows.Count Then
             Exit Sub
@@ -69,7 +69,7 @@ Public Class ogrenciyukleme
         Dim emin As MsgBoxResult
         Dim deletesorgu As String
         Dim silkomut As OleDbCommand
-        emin = MsgBox(basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(0).ToString & vbCr & basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(1).ToString & vbCr & basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(2).ToString & vbCr & basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(3).ToString & vbCr & vbCr & "Yukarıdaki öğrenciyi silmek istediğinizden emin misin?", vbYesNo, "EMİN MİSİN?")
+        emin = MsgBox(basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(0).ToString & vbCr & basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(1).ToString & vbCr & basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(2).ToString & vbCr & basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(3).ToString & vbCr & vbCr & "Yukarıdaki öğrenciyi silmek istediğinizden emin misin?", vbYesNo, "EMİN MİSİN?")
         If emin = vbYes Then
             ' Archive rows are matched on all four values of the selected student, so results
             ' saved under a different class or name are kept. They are removed before the student
@@ -77,10 +77,10 @@ Public Class ogrenciyukleme
             If CheckBox1.IsChecked = True Then
                 deletesorgu = "DELETE FROM depo WHERE kod=? AND sinifi=? AND numarasi=? AND adisoyadi=? "
                 silkomut = New OleDbCommand(deletesorgu, basla.geneldegiskenler.baglanti)
-                silkomut.Parameters.AddWithValue("kod", basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(0).ToString)
-                silkomut.Parameters.AddWithValue("sinifi", basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(1).ToString)
-                silkomut.Parameters.AddWithValue("numarasi", basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(2).ToString)
-                silkomut.Parameters.AddWithValue("adisoyadi", basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(3).ToString)
+                silkomut.Parameters.AddWithValue("kod", basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(0).ToString)
+                silkomut.Parameters.AddWithValue("sinifi", basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(1).ToString)
+                silkomut.Parameters.AddWithValue("numarasi", basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(2).ToString)
+                silkomut.Parameters.AddWithValue("adisoyadi", basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(3).ToString)
                 basla.geneldegiskenler.baglanti.Open()
                 silkomut.ExecuteNonQuery()
                 basla.geneldegiskenler.baglanti.Close()
@@ -89,10 +89,10 @@ Public Class ogrenciyukleme
             ' the grid reflects the database.
             deletesorgu = "DELETE FROM ogrenciler WHERE kod=? AND sinifi=? AND numarasi=? AND adisoyadi=? "
             silkomut = New OleDbCommand(deletesorgu, basla.geneldegiskenler.baglanti)
-            silkomut.Parameters.AddWithValue("kod", basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(0).ToString)
-            silkomut.Parameters.AddWithValue("sinifi", basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(1).ToString)
-            silkomut.Parameters.AddWithValue("numarasi", basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(2).ToString)
-            silkomut.Parameters.AddWithValue("adisoyadi", basla.geneldegiskenler.veritablosuogrenciyukleme.Rows(satir).Item(3).ToString)
+            silkomut.Parameters.AddWithValue("kod", basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(0).ToString)
+            silkomut.Parameters.AddWithValue("sinifi", basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(1).ToString)
+            silkomut.Parameters.AddWithValue("numarasi", basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(2).ToString)
+            silkomut.Parameters.AddWithValue("adisoyadi", basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView(satir).Item(3).ToString)
             basla.geneldegiskenler.baglanti.Open()
             silkomut.ExecuteNonQuery()
             basla.geneldegiskenler.baglanti.Close()
@@ -154,15 +154,18 @@ Public Class ogrenciyukleme
                 ' sinifi, numarasi, adisoyadi.
                 Dim cmd As New OleDbCommand("select AdıSoyadı,Numarası,Sınıfı,KurumKodu from [Sayfa1$] where AdıSoyadı<>''", cnn)
                 cnn.Open()
-                Dim dtr As OleDbDataReader = cmd.ExecuteReader
-                While dtr.Read
-                    Dim satir As New satir2
-                    For c As Integer = 0 To 3
-                        satir.veri(c) = dtr(c).ToString
-                    Next
-                    satirlar.Add(satir)
-                End While
-                cnn.Close()
+                Try
+                    Dim dtr As OleDbDataReader = cmd.ExecuteReader
+                    While dtr.Read
+                        Dim satir As New satir2
+                        For c As Integer = 0 To 3
+                            satir.veri(c) = dtr(c).ToString
+                        Next
+                        satirlar.Add(satir)
+                    End While
+                Finally
+                    cnn.Close()
+                End Try
                 a = 0
                 ' With an empty sheet this divides by zero and gives infinity. The step is never
                 ' added to the bar, because the first tick already sees a equal to the count and
@@ -200,13 +203,13 @@ Public Class ogrenciyukleme
                 Exit Sub
             Else
                 ' Class level check. A class starting with 1 needs 0, 1 or 2 as its second
-                ' character, giving levels 10 to 12. Any other class must start with a digit from
-                ' 1 to 9. A letter, space or symbol in front fails here.
+                ' character, giving levels 10 to 12, or a slash for level 1. Any other class must
+                ' start with a digit from 1 to 9. A letter, space or symbol in front fails here.
                 If satirlar(a).veri(2).ToUpper.Substring(0, 1) = "1" Then
                     Dim varmi As Boolean = False
                     Dim sıra As Integer = 0
                     While sıra < 3
-                        If satirlar(a).veri(2).ToUpper.Substring(1, 1) = sıra.ToString Then
+                        If Mid(satirlar(a).veri(2), 2, 1) = sıra.ToString Or Mid(satirlar(a).veri(2), 2, 1) = "/" Then
                             varmi = True
                             Exit While
                         End If
@@ -245,13 +248,13 @@ Public Class ogrenciyukleme
                                 icsıra += 1
                             End While
                             If varmi = True Then
-                                If Not satirlar(a).veri(2).ToUpper.Substring(2, 1) = "/" Then
+                                If Not Mid(satirlar(a).veri(2), 3, 1) = "/" Then
                                     taksimformatauygunmu = False
                                 End If
                             End If
                         End If
                     Else
-                        If Not satirlar(a).veri(2).ToUpper.Substring(1, 1) = "/" Then
+                        If Not Mid(satirlar(a).veri(2), 2, 1) = "/" Then
                             taksimformatauygunmu = False
                         End If
                     End If

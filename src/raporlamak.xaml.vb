@@ -52,10 +52,10 @@ Public Class raporlamak
     Dim komut As OleDbCommand
     Dim komut2 As OleDbCommand
     ''' <summary>
-    ''' Because this field is created with New, Excel starts when the window is constructed. Timer1
-    ''' and Timer2 open their workbooks in this instance.
+    ''' Excel starts with the first school or section report, so a window closed without one starts
+    ''' none. Timer1 and Timer2 open their workbooks in this instance.
     ''' </summary>
-    Dim xluygulama As New Excel.Application
+    Dim xluygulama As Excel.Application
     Dim xlkitap As Excel.Workbook
     Dim xlsayfa As Excel.Worksheet
     Dim geciciokul As okul
@@ -504,16 +504,22 @@ Public Class raporlamak
         Dim depokopya As String = geneldegiskenler.yol & "/veriler\okulsinavbilgileri.xlsx"
         ' The template is copied so it stays untouched. The old copy is deleted first because
         ' CopyFile without overwrite throws when the target exists. If the delete or the copy
-        ' fails, the error is ignored and whatever file is already at that path is opened.
+        ' fails, the report stops and the window is enabled again.
         Try
             If My.Computer.FileSystem.FileExists(geneldegiskenler.yol & "/veriler\okulRapor.xlsx") Then
                 My.Computer.FileSystem.DeleteFile(geneldegiskenler.yol & "/veriler\okulRapor.xlsx")
             End If
             My.Computer.FileSystem.CopyFile(depokopya, geneldegiskenler.yol & "/veriler\okulRapor.xlsx")
         Catch ex As Exception
-
+            MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+            Me.IsEnabled = True
+            bekle.Visibility = Visibility.Hidden
+            Exit Sub
         End Try
 
+        If xluygulama Is Nothing Then
+            xluygulama = New Excel.Application
+        End If
         xlkitap = xluygulama.Workbooks.Open(geneldegiskenler.yol & "/veriler\okulRapor.xlsx")
         xlsayfa = xlkitap.Sheets("Sayfa1")
         Dim kopyalisteir1 As New List(Of ogrenci)
@@ -828,7 +834,7 @@ Public Class raporlamak
 
             For l = 0 To sinavagirenokullistesi.Count - 2
                 For k = l + 1 To sinavagirenokullistesi.Count - 1
-                    If sinavagirenokullistesi(k).kurumtopnet > sinavagirenokullistesi(l).kurumtopnet Then
+                    If sinavagirenokullistesi(k).kurumtopnet / sinavagirenokullistesi(k).sinavagirenogrencisayisi > sinavagirenokullistesi(l).kurumtopnet / sinavagirenokullistesi(l).sinavagirenogrencisayisi Then
                         geciciokul = sinavagirenokullistesi(l)
                         sinavagirenokullistesi(l) = sinavagirenokullistesi(k)
                         sinavagirenokullistesi(k) = geciciokul
@@ -836,8 +842,9 @@ Public Class raporlamak
                 Next
             Next
             ' kurumtopnet is never divided in place, so it still holds the school's sum. It is
-            ' turned into a per-entrant value here, in the loop below, and again when the school's
-            ' sheet is written. For example, a sum of 1800 over 30 entrants gives 60.
+            ' turned into a per-entrant value in the sort above, here, in the loop below, and again
+            ' when the school's sheet is written. For example, a sum of 1800 over 30 entrants gives
+            ' 60.
             enyuksekokul.kurumtopnet = sinavagirenokullistesi(0).kurumtopnet / sinavagirenokullistesi(0).sinavagirenogrencisayisi
             toplambirsey = 0
             For k = 0 To sinavagirenokullistesi.Count - 1
@@ -848,7 +855,8 @@ Public Class raporlamak
 
             ' Sorting again by top-ten share returns the list to the criterion used for the
             ' summary rows before Timer6 walks it. kurumpuansiralamasi and
-            ' enyuksekokul.okulsinavortalamapuani are both taken from this ordering.
+            ' enyuksekokul.okulsinavortalamapuani come from the average scores themselves: a
+            ' school's rank is one more than the number of schools with a higher average.
             For l = 0 To sinavagirenokullistesi.Count - 2
                 For k = l + 1 To sinavagirenokullistesi.Count - 1
                     If sinavagirenokullistesi(k).yuzdeonogrenciyuzdesi > sinavagirenokullistesi(l).yuzdeonogrenciyuzdesi Then
@@ -858,10 +866,11 @@ Public Class raporlamak
                     End If
                 Next
             Next
-            enyuksekokul.okulsinavortalamapuani = sinavagirenokullistesi(0).okulsinavortalamapuani
+            enyuksekokul.okulsinavortalamapuani = sinavagirenokullistesi.Max(Function(o) o.okulsinavortalamapuani)
             toplambirsey = 0
             For k = 0 To sinavagirenokullistesi.Count - 1
-                sinavagirenokullistesi(k).kurumpuansiralamasi = k + 1
+                Dim ortalama As Double = sinavagirenokullistesi(k).okulsinavortalamapuani
+                sinavagirenokullistesi(k).kurumpuansiralamasi = sinavagirenokullistesi.Where(Function(o) o.okulsinavortalamapuani > ortalama).Count() + 1
                 toplambirsey += sinavagirenokullistesi(k).okulsinavortalamapuani
             Next
             ilceortalamasi.okulsinavortalamapuani = toplambirsey / sinavagirenokullistesi.Count
@@ -1294,7 +1303,8 @@ Public Class raporlamak
         Dim secilimkodu As String = ""
         Dim secilisinifduzeyi As String = ""
         Dim subeler As New List(Of kurumdakisubeler)
-        If sinifduzeyi2.Items.Count <> 0 Then
+        ' Panel3's reports read Panel3's institution and grade, and Panel4's reports Panel4's.
+        If (subekarsilastirmacinsi = "Net" Or subekarsilastirmacinsi = "Puan") And sinifduzeyi2.Items.Count <> 0 Then
             ' The grade prefix comes from the combo text. "7.SINIF" has "." at index 1 and gives
             ' "7"; "10.SINIF" gives "10".
             If sinifduzeyi2.Text.Substring(1, 1) = "." Then
@@ -1382,9 +1392,17 @@ Public Class raporlamak
                 End If
                 My.Computer.FileSystem.CopyFile(dosyaadi, geneldegiskenler.yol & "/veriler\subeRapor.xlsx")
             Catch ex As Exception
-
+                MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                Timer2.Stop()
+                bekle2.Visibility = Visibility.Hidden
+                bekle3.Visibility = Visibility.Hidden
+                Me.IsEnabled = True
+                Exit Sub
             End Try
 
+            If xluygulama Is Nothing Then
+                xluygulama = New Excel.Application
+            End If
             xlkitap = xluygulama.Workbooks.Open(geneldegiskenler.yol & "/veriler\subeRapor.xlsx")
 
         End If
@@ -1402,9 +1420,17 @@ Public Class raporlamak
                 End If
                 My.Computer.FileSystem.CopyFile(dosyaadi, geneldegiskenler.yol & "/veriler\subeRapor1.xlsx")
             Catch ex As Exception
-
+                MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                Timer2.Stop()
+                bekle2.Visibility = Visibility.Hidden
+                bekle3.Visibility = Visibility.Hidden
+                Me.IsEnabled = True
+                Exit Sub
             End Try
 
+            If xluygulama Is Nothing Then
+                xluygulama = New Excel.Application
+            End If
             xlkitap = xluygulama.Workbooks.Open(geneldegiskenler.yol & "/veriler\subeRapor1.xlsx")
         End If
 
@@ -1828,6 +1854,8 @@ Public Class raporlamak
     ''' </summary>
     Private Sub Timer4_Tick(sender As Object, e As EventArgs)
         Timer4.Stop()
+        ' Cleared first so a second click does not list every exam twice.
+        sinavsec.Items.Clear()
         Dim okuma As OleDbDataReader
         Dim sorgu As String = "select * from sinavlar"
         komut = New OleDbCommand(sorgu, geneldegiskenler.baglanti)

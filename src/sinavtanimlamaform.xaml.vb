@@ -20,7 +20,7 @@ Public Class sinavtanimlamaform
     Private Sub siniftanimlamaform_Load(sender As Object, e As EventArgs) Handles MyBase.Loaded
         duzenlemepaneli.Visibility = Visibility.Visible
         ' Both grids show the same DefaultView, so one refresh updates both. SelectedIndex is used
-        ' later as a row index in this table, which holds only while the view keeps table order.
+        ' later as a row index in this view, which follows the grids' sort order.
         DataGridView1.ItemsSource = geneldegiskenler.veritablosusinavtanimlama.DefaultView
         ' Widths are set by position, so the table must have at least five columns in the order
         ' name, date, publisher, institution code, grade.
@@ -101,7 +101,7 @@ Public Class sinavtanimlamaform
         Dim komutcalistir As OleDbCommand
         Dim depokomutcumlesi As String
         Dim depokomutcalistir As OleDbCommand
-        Dim onayal As MsgBoxResult = MsgBox(geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(0).ToString + vbCr + geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(1).ToString + vbCr + geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(2).ToString + vbCr & vbCr & "Yukarıdaki sınavı silmek istediğinizden emin misin?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
+        Dim onayal As MsgBoxResult = MsgBox(geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(0).ToString + vbCr + geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(1).ToString + vbCr + geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(2).ToString + vbCr & vbCr & "Yukarıdaki sınavı silmek istediğinizden emin misin?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
         If onayal = vbYes Then
 
             ' Results are deleted before the exam, using the same name, date and publisher as the
@@ -109,9 +109,9 @@ Public Class sinavtanimlamaform
             If CheckBox1.IsChecked = True Then
                 depokomutcumlesi = "DELETE FROM depo WHERE sinavadi=? AND sinavtarihi=? AND sinavyayini=? "
                 depokomutcalistir = New OleDbCommand(depokomutcumlesi, geneldegiskenler.baglanti)
-                depokomutcalistir.Parameters.AddWithValue("@sinavadi", geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(0).ToString)
-                depokomutcalistir.Parameters.AddWithValue("@sinavtarihi", geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(1).ToString)
-                depokomutcalistir.Parameters.AddWithValue("@sinavyayini", geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(2).ToString)
+                depokomutcalistir.Parameters.AddWithValue("@sinavadi", geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(0).ToString)
+                depokomutcalistir.Parameters.AddWithValue("@sinavtarihi", geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(1).ToString)
+                depokomutcalistir.Parameters.AddWithValue("@sinavyayini", geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(2).ToString)
                 geneldegiskenler.baglanti.Open()
                 depokomutcalistir.ExecuteNonQuery()
                 geneldegiskenler.baglanti.Close()
@@ -121,9 +121,9 @@ Public Class sinavtanimlamaform
             ' upper-cased copies of the stored values.
             komutcumlesi = "DELETE FROM sinavlar WHERE sinavadi=? AND sinavtarihi=? AND sinavyayini=? "
             komutcalistir = New OleDbCommand(komutcumlesi, geneldegiskenler.baglanti)
-            komutcalistir.Parameters.AddWithValue("@sinavadi", geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(0).ToString)
-            komutcalistir.Parameters.AddWithValue("@sinavtarihi", geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(1).ToString)
-            komutcalistir.Parameters.AddWithValue("@sinavyayini", geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(2).ToString)
+            komutcalistir.Parameters.AddWithValue("@sinavadi", geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(0).ToString)
+            komutcalistir.Parameters.AddWithValue("@sinavtarihi", geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(1).ToString)
+            komutcalistir.Parameters.AddWithValue("@sinavyayini", geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(2).ToString)
             geneldegiskenler.baglanti.Open()
             komutcalistir.ExecuteNonQuery()
             geneldegiskenler.baglanti.Close()
@@ -173,6 +173,11 @@ Public Class sinavtanimlamaform
 
         Dim selectedindex As Integer
         selectedindex = DataGridView2.SelectedIndex
+        ' Another exam may not be renamed to a name already in use.
+        If sinavadi2.Text.ToUpper <> geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(0).ToString.ToUpper And geneldegiskenler.sinavlarliste.Contains(sinavadi2.Text.ToUpper) Then
+            MsgBox("Bu isimde başka bir sınav mevcuttur.", MsgBoxStyle.Exclamation, "KAYIT MEVCUT")
+            Exit Sub
+        End If
         Dim komutcumlesi As String
         Dim komutcalistir As OleDbCommand
         Dim depokomutcumlesi As String
@@ -185,7 +190,7 @@ Public Class sinavtanimlamaform
         komutcalistir.Parameters.AddWithValue("@sinavtarihi", tarih2.Text.ToUpper)
         komutcalistir.Parameters.AddWithValue("@sinavyayini", yayin2.Text.ToUpper)
         komutcalistir.Parameters.AddWithValue("@sinifseviye", sinifduzeyi2.Text.ToUpper)
-        komutcalistir.Parameters.AddWithValue("@eskisinavadi", geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(0).ToString.ToUpper)
+        komutcalistir.Parameters.AddWithValue("@eskisinavadi", geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(0).ToString.ToUpper)
         geneldegiskenler.baglanti.Open()
         komutcalistir.ExecuteNonQuery()
         geneldegiskenler.baglanti.Close()
@@ -198,7 +203,7 @@ Public Class sinavtanimlamaform
         depokomutcalistir.Parameters.AddWithValue("@sinavtarihi", tarih2.Text.ToUpper)
         depokomutcalistir.Parameters.AddWithValue("@sinavyayini", yayin2.Text.ToUpper)
         depokomutcalistir.Parameters.AddWithValue("@sinifseviye", sinifduzeyi2.Text.ToUpper)
-        depokomutcalistir.Parameters.AddWithValue("@eskisinavadi", geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(0).ToString.ToUpper)
+        depokomutcalistir.Parameters.AddWithValue("@eskisinavadi", geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(0).ToString.ToUpper)
         geneldegiskenler.baglanti.Open()
         depokomutcalistir.ExecuteNonQuery()
         geneldegiskenler.baglanti.Close()
@@ -211,22 +216,22 @@ Public Class sinavtanimlamaform
         Dim selectedindex As Integer
         Dim Hata As Exception
         Try
-            ' Clicking a header or an empty area gives -1. Rows(-1) then throws, and the outer
+            ' Clicking a header or an empty area gives -1. DefaultView(-1) then throws, and the outer
             ' Catch ignores the click.
             selectedindex = DataGridView2.SelectedIndex
-            sinavadi2.Text = geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(0).ToString
-            tarih2.Text = geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(1).ToString
-            yayin2.Text = geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(2).ToString
+            sinavadi2.Text = geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(0).ToString
+            tarih2.Text = geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(1).ToString
+            yayin2.Text = geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(2).ToString
             Try
                 ' IndexOf returns -1 for a value missing from the list. Item(-1) then throws and
                 ' the Catch clears the selection.
-                Dim index = kurumkodu2.Items.IndexOf(geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(3).ToString)
+                Dim index = kurumkodu2.Items.IndexOf(geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(3).ToString)
                 kurumkodu2.SelectedItem = kurumkodu2.Items.Item(index)
             Catch Hata
                 kurumkodu2.SelectedItem = Nothing
             End Try
             Try
-                Dim index = sinifduzeyi2.Items.IndexOf(geneldegiskenler.veritablosusinavtanimlama.Rows(selectedindex).Item(4).ToString)
+                Dim index = sinifduzeyi2.Items.IndexOf(geneldegiskenler.veritablosusinavtanimlama.DefaultView(selectedindex).Item(4).ToString)
                 sinifduzeyi2.SelectedItem = sinifduzeyi2.Items.Item(index)
             Catch Hata
                 sinifduzeyi2.SelectedItem = Nothing

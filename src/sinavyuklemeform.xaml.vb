@@ -35,6 +35,10 @@ Class sinavyuklemeform
         dosyacagir.Filter = "Excel Şablonu |*.xls"
         If dosyacagir.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Try
+                ' An import still ticking is stopped before its counters are reset.
+                If timer IsNot Nothing Then
+                    timer.Stop()
+                End If
                 ' These counters are reset so a second import in the same window starts from zero.
                 a = 0
                 artis = 0
@@ -49,22 +53,34 @@ Class sinavyuklemeform
                 ' Rows whose number is 0 are left out.
                 Dim AktarmaKomutu As New OleDbCommand("select KurumKodu,Numarası,AdıSoyadı,Sınıfı,TD,TY,TN,SD,SY,SN,DD,DY,DN,İD,İY,İN,MD,MY,MN,FD,FY,FN,ToD,ToY,ToN,LGS,S,O,İlçe,İl,G from [Sayfa1$] where Numarası<>0", AktarmaBaglantisi)
                 AktarmaBaglantisi.Open()
-                Dim AktarmaOkuyucu As OleDbDataReader
-                AktarmaOkuyucu = AktarmaKomutu.ExecuteReader
-                While AktarmaOkuyucu.Read
-                    Dim aktarılacakveri As New sinavsatir
-                    For i = 0 To 30 Step 1
-                        aktarılacakveri.veri(i) = AktarmaOkuyucu.Item(i).ToString.ToUpper
-                    Next
-                    veriliste.Add(aktarılacakveri)
-                    sayi = sayi + 1
-                End While
-                AktarmaBaglantisi.Close()
+                Try
+                    Dim AktarmaOkuyucu As OleDbDataReader
+                    AktarmaOkuyucu = AktarmaKomutu.ExecuteReader
+                    While AktarmaOkuyucu.Read
+                        Dim aktarılacakveri As New sinavsatir
+                        For i = 0 To 30 Step 1
+                            aktarılacakveri.veri(i) = AktarmaOkuyucu.Item(i).ToString.ToUpper
+                        Next
+                        veriliste.Add(aktarılacakveri)
+                        sayi = sayi + 1
+                    End While
+                Finally
+                    AktarmaBaglantisi.Close()
+                End Try
 
                 ' With 40 rows each tick adds 2.5 to the bar. With no rows the first tick already
-                ' finds a equal to sayi, so nothing is saved and only the summary and backup run.
+                ' finds a equal to sayi, so nothing is saved and only the summary runs.
                 artis = 100 / sayi
                 bar.Visibility = Windows.Visibility.Visible
+                Try
+                    ' The backup is taken from kveriler.mdb before any row is written, so undo
+                    ' returns to this point. File errors are swallowed so the import still runs.
+                    If My.Computer.FileSystem.FileExists(geneldegiskenler.yol & "/veriler\yedekveriler.mdb") Then
+                        My.Computer.FileSystem.DeleteFile(geneldegiskenler.yol & "/veriler\yedekveriler.mdb")
+                    End If
+                    My.Computer.FileSystem.CopyFile(geneldegiskenler.yol & "/veriler\kveriler.mdb", geneldegiskenler.yol & "/veriler\yedekveriler.mdb")
+                Catch ex As Exception
+                End Try
                 timer = New System.Windows.Threading.DispatcherTimer
                 ' One sheet row is handled per tick, so the window keeps redrawing and the bar
                 ' moves between rows.
@@ -88,16 +104,6 @@ Class sinavyuklemeform
             If hatavarmi = False Then
                 tebrikler.Visibility = Windows.Visibility.Visible
             End If
-            Try
-                ' The backup is taken from kveriler.mdb after the rows are written. File errors
-                ' are swallowed so the summary message still appears.
-                If My.Computer.FileSystem.FileExists(geneldegiskenler.yol & "/veriler\yedekveriler.mdb") Then
-                    My.Computer.FileSystem.DeleteFile(geneldegiskenler.yol & "/veriler\yedekveriler.mdb")
-                End If
-                My.Computer.FileSystem.CopyFile(geneldegiskenler.yol & "/veriler\kveriler.mdb", geneldegiskenler.yol & "/veriler\yedekveriler.mdb")
-            Catch ex As Exception
-            End Try
-
             MsgBox(yuklenenverisayisi.ToString & " adet kayıt başarıyla kaydedildi." & Chr(13) & birebiraynıveriler.ToString & " adet kayıt zaten kayıtlı olduğundan tekrardan kaydedilmedi.", vbInformation, "TEBRİKLER")
             bar.Value = 0
             bar.Visibility = Windows.Visibility.Hidden
@@ -236,9 +242,14 @@ Class sinavyuklemeform
 
             Case MsgBoxResult.Yes
                 ' This overwrites the live database with the backup copy, so the shared connection
-                ' must be closed at this point.
+                ' must be closed at this point. Without a backup the live database is kept.
+                If Not My.Computer.FileSystem.FileExists(geneldegiskenler.yol & "/veriler\yedekveriler.mdb") Then
+                    MsgBox("Geri alınacak bir yükleme bulunamadı.", MsgBoxStyle.Exclamation, "DİKKAT!")
+                    Exit Sub
+                End If
                 My.Computer.FileSystem.DeleteFile(geneldegiskenler.yol & "/veriler\kveriler.mdb")
                 My.Computer.FileSystem.CopyFile(geneldegiskenler.yol & "/veriler\yedekveriler.mdb", geneldegiskenler.yol & "/veriler\kveriler.mdb")
+                baslatkodlari()
                 MsgBox("Geri Alma İşlemi Başarılı")
             Case MsgBoxResult.No
 

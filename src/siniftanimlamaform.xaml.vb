@@ -121,14 +121,14 @@ Class siniftanimlamaform
             MsgBox("Önce Bir Sınıf Seçiniz!")
         Else
             Dim sira As Integer = DataGridView1.SelectedIndex
-            Dim cevap As MsgBoxResult = MsgBox(geneldegiskenler.veritablosusiniftanimlama.Rows(sira).Item(0).ToString & vbCr & geneldegiskenler.veritablosusiniftanimlama.Rows(sira).Item(1).ToString & vbCr & vbCr & "Yukarıdaki sınıfı silmek istediğinizden emin misin?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
+            Dim cevap As MsgBoxResult = MsgBox(geneldegiskenler.veritablosusiniftanimlama.DefaultView(sira).Item(0).ToString & vbCr & geneldegiskenler.veritablosusiniftanimlama.DefaultView(sira).Item(1).ToString & vbCr & vbCr & "Yukarıdaki sınıfı silmek istediğinizden emin misin?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
             If cevap = MsgBoxResult.Yes Then
                 Dim sorgu As String = "DELETE FROM siniflar WHERE kod=? AND sinifadi=?"
                 Dim silmekomut As New OleDb.OleDbCommand(sorgu, geneldegiskenler.baglanti)
                 ' Positional parameters: kod must be added before sinifadi to match the WHERE
                 ' clause.
-                silmekomut.Parameters.AddWithValue("@kod", geneldegiskenler.veritablosusiniftanimlama.Rows(sira).Item(0).ToString)
-                silmekomut.Parameters.AddWithValue("@sinifadi", geneldegiskenler.veritablosusiniftanimlama.Rows(sira).Item(1).ToString)
+                silmekomut.Parameters.AddWithValue("@kod", geneldegiskenler.veritablosusiniftanimlama.DefaultView(sira).Item(0).ToString)
+                silmekomut.Parameters.AddWithValue("@sinifadi", geneldegiskenler.veritablosusiniftanimlama.DefaultView(sira).Item(1).ToString)
                 geneldegiskenler.baglanti.Open()
                 silmekomut.ExecuteNonQuery()
                 geneldegiskenler.baglanti.Close()

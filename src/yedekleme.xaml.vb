@@ -45,10 +45,14 @@ Public Class yedekleme
         Else
             Dim cevap As MsgBoxResult = MsgBox("Şu anki verileri silip seçili yedekteki verileri geri yüklemek istediğinizden emin misiniz?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
             If cevap = MsgBoxResult.Yes Then
-                ' The live data file is removed first, because CopyFile will not overwrite an
-                ' existing file.
-                My.Computer.FileSystem.DeleteFile(geneldegiskenler.yol & "/veriler\kveriler.mdb")
-                My.Computer.FileSystem.CopyFile(geneldegiskenler.yol & "/yedekler\" & ListBox1.SelectedItem.ToString, geneldegiskenler.yol & "/veriler\kveriler.mdb")
+                ' CopyFile overwrites the live data file only once the backup can be read, so a
+                ' missing or locked backup leaves the current data in place.
+                Try
+                    My.Computer.FileSystem.CopyFile(geneldegiskenler.yol & "/yedekler\" & ListBox1.SelectedItem.ToString, geneldegiskenler.yol & "/veriler\kveriler.mdb", True)
+                Catch ex As Exception
+                    MsgBox("Seçili yedek geri yüklenemedi." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
+                    Exit Sub
+                End Try
                 baslatkodlari()
                 listele()
                 MsgBox("Seçili yedek geri yüklendi.", MsgBoxStyle.Information, "BAŞARILI")
