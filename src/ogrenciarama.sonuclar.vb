@@ -424,7 +424,7 @@ Partial Public Class ogrenciarama
         datagridview1cellclick()
     End Sub
 
-    Private Sub okuladi_KeyUp(sender As Object, e As KeyEventArgs) Handles ogrencino.KeyUp, ogrenciadi.KeyUp
+    Private Sub ogrenci_KeyUp(sender As Object, e As KeyEventArgs) Handles ogrencino.KeyUp, ogrenciadi.KeyUp
         If e.Key = Key.Enter Then
             If kurumkodu.Text = "" Then
                 MsgBox("Kurum adını seçilmesi zorunludur.")

@@ -17,12 +17,12 @@ Public Class ogrenciyukleme
     ''' <summary>
     ''' Closing this window brings back the start window.
     ''' </summary>
-    Private Sub siniftanimlama_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+    Private Sub ogrenciyukleme_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Dim geri As New baslangic
         geri.Show()
     End Sub
 
-    Private Sub siniftanimlama_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
+    Private Sub ogrenciyukleme_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         Me.DataGridView1.ItemsSource = basla.geneldegiskenler.veritablosuogrenciyukleme.DefaultView
         For i As Integer = 0 To basla.geneldegiskenler.kurumlarliste.Count - 1
             Me.kurumkodu.Items.Add(basla.geneldegiskenler.kurumlarliste(i).kurumkodu)

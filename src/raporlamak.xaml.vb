@@ -77,7 +77,7 @@ Public Class raporlamak
     ''' <summary>
     ''' Closing this window always shows a new baslangic window.
     ''' </summary>
-    Private Sub siniftanimlamaform_FormClosed(sender As Object, e As EventArgs) Handles Me.Closed
+    Private Sub raporlamak_Closed(sender As Object, e As EventArgs) Handles Me.Closed
         Dim a As New baslangic
         a.Show()
     End Sub

@@ -17,7 +17,7 @@ Public Class sinavtanimlamaform
     ''' duzenlemepaneli sits above the first Canvas in the Grid, so showing it shows the add/delete
     ''' panel and hiding it reveals the edit panel underneath.
     ''' </summary>
-    Private Sub siniftanimlamaform_Load(sender As Object, e As EventArgs) Handles MyBase.Loaded
+    Private Sub sinavtanimlamaform_Load(sender As Object, e As EventArgs) Handles MyBase.Loaded
         duzenlemepaneli.Visibility = Visibility.Visible
         ' Both grids show the same DefaultView, so one refresh updates both. SelectedIndex is used
         ' later as a row index in this view, which follows the grids' sort order.

@@ -20,7 +20,7 @@ Class sinavyuklemeform
         anaform.Show()
     End Sub
 
-    Private Sub siniftanimlamaform_Load(sender As Object, e As EventArgs) Handles Me.Loaded
+    Private Sub sinavyuklemeform_Load(sender As Object, e As EventArgs) Handles Me.Loaded
         bar.Visibility = Windows.Visibility.Hidden
         For i = 0 To geneldegiskenler.sinavlarliste.Count - 1 Step 1
             sinavlar.Items.Add(geneldegiskenler.sinavlarliste(i))
