@@ -25,7 +25,7 @@ Public Class basla
         Public Shared veritablosusiniftanimlama As New DataTable
         Public Shared veritablosuogrenciyukleme As New DataTable
         Public Shared veritablosusinavtanimlama As New DataTable
-        Public Shared veritablosukuruntanimlana As New DataTable
+        Public Shared veritablosukurumtanimlama As New DataTable
         Public Shared veritablosuogrenciarama As New DataTable
         Public Shared veritablosuogrencisiralama As New DataTable
         Public Shared depo As New DataTable
@@ -173,8 +173,8 @@ Public Class basla
         End While
         geneldegiskenler.baglanti.Close()
 
-        geneldegiskenler.veritablosukuruntanimlana.Columns.Add("KURUM KODU")
-        geneldegiskenler.veritablosukuruntanimlana.Columns.Add("OKUL ADI")
+        geneldegiskenler.veritablosukurumtanimlama.Columns.Add("KURUM KODU")
+        geneldegiskenler.veritablosukurumtanimlama.Columns.Add("OKUL ADI")
 
         Dim sorgu7 As String = "select * from kurumlar"
         komut = New OleDbCommand(sorgu7, geneldegiskenler.baglanti)
@@ -182,7 +182,7 @@ Public Class basla
         Dim veri7 As OleDbDataReader
         veri7 = komut.ExecuteReader()
         While veri7.Read()
-            geneldegiskenler.veritablosukuruntanimlana.Rows.Add(veri7(0).ToString.ToUpper,
+            geneldegiskenler.veritablosukurumtanimlama.Rows.Add(veri7(0).ToString.ToUpper,
                                                                 veri7(1).ToString.ToUpper)
         End While
         geneldegiskenler.baglanti.Close()
@@ -335,7 +335,7 @@ Public Class basla
         geneldegiskenler.veritablosusiniftanimlama.Clear()
         geneldegiskenler.veritablosuogrenciyukleme.Clear()
         geneldegiskenler.veritablosusinavtanimlama.Clear()
-        geneldegiskenler.veritablosukuruntanimlana.Clear()
+        geneldegiskenler.veritablosukurumtanimlama.Clear()
         geneldegiskenler.veritablosuogrenciarama.Clear()
         geneldegiskenler.veritablosuogrencisiralama.Clear()
         geneldegiskenler.depo.Clear()
@@ -420,7 +420,7 @@ Public Class basla
         Dim veri7 As OleDbDataReader
         veri7 = komut.ExecuteReader()
         While veri7.Read()
-            geneldegiskenler.veritablosukuruntanimlana.Rows.Add(veri7(0).ToString.ToUpper, veri7(1).ToString.ToUpper)
+            geneldegiskenler.veritablosukurumtanimlama.Rows.Add(veri7(0).ToString.ToUpper, veri7(1).ToString.ToUpper)
         End While
         geneldegiskenler.baglanti.Close()
 

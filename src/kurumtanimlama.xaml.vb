@@ -13,7 +13,7 @@ Public Class kurumtanimlama
     Private Sub kurumtanimlama_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         ' Binding to DefaultView means rows cleared or added in listeyidoldur show in the grid
         ' without rebinding.
-        DataGridView1.ItemsSource = geneldegiskenler.veritablosukuruntanimlana.DefaultView
+        DataGridView1.ItemsSource = geneldegiskenler.veritablosukurumtanimlama.DefaultView
 
         ' Assumes the table has at least two columns, code then name.
         DataGridView1.Columns(0).Width = 100
@@ -25,7 +25,7 @@ Public Class kurumtanimlama
     ''' and column 1 (name). Each pass opens and closes the shared connection.
     ''' </summary>
     Private Sub listeyidoldur()
-        geneldegiskenler.veritablosukuruntanimlana.Clear()
+        geneldegiskenler.veritablosukurumtanimlama.Clear()
         Dim oku As OleDbDataReader
         Dim sorgu As String = "select * from kurumlar"
         komut = New OleDbCommand(sorgu, geneldegiskenler.baglanti)
@@ -33,7 +33,7 @@ Public Class kurumtanimlama
         oku = komut.ExecuteReader
 
         Do While oku.Read
-            geneldegiskenler.veritablosukuruntanimlana.Rows.Add(oku.Item(0).ToString.ToUpper, oku.Item(1).ToString.ToUpper)
+            geneldegiskenler.veritablosukurumtanimlama.Rows.Add(oku.Item(0).ToString.ToUpper, oku.Item(1).ToString.ToUpper)
         Loop
         geneldegiskenler.baglanti.Close()
         geneldegiskenler.kurumlarliste.Clear()
@@ -65,8 +65,8 @@ Public Class kurumtanimlama
         Else
             ' Compares against the loaded table, not the database. Stored codes are upper-cased,
             ' so this duplicate check ignores letter case.
-            For i = 0 To geneldegiskenler.veritablosukuruntanimlana.Rows.Count - 1 Step 1
-                If geneldegiskenler.veritablosukuruntanimlana.Rows(i)(0).ToString = kurumkodu.Text.ToUpper Then
+            For i = 0 To geneldegiskenler.veritablosukurumtanimlama.Rows.Count - 1 Step 1
+                If geneldegiskenler.veritablosukurumtanimlama.Rows(i)(0).ToString = kurumkodu.Text.ToUpper Then
                     kayitvar = 1
                 End If
             Next
@@ -100,17 +100,17 @@ Public Class kurumtanimlama
 
 
         ' SelectedIndex is -1 when nothing is selected, and then nothing happens.
-        If i < 0 Or i >= geneldegiskenler.veritablosukuruntanimlana.Rows.Count Then
+        If i < 0 Or i >= geneldegiskenler.veritablosukurumtanimlama.Rows.Count Then
 
         Else
             Dim silsorgu As String
             Dim msx As MsgBoxResult
-            msx = MsgBox(geneldegiskenler.veritablosukuruntanimlana.DefaultView(i)(0).ToString + Chr(13) + geneldegiskenler.veritablosukuruntanimlana.DefaultView(i)(1).ToString + Chr(13) + Chr(13) + "Yukarıdaki okulu silmek istediğinizden emin misin?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
+            msx = MsgBox(geneldegiskenler.veritablosukurumtanimlama.DefaultView(i)(0).ToString + Chr(13) + geneldegiskenler.veritablosukurumtanimlama.DefaultView(i)(1).ToString + Chr(13) + Chr(13) + "Yukarıdaki okulu silmek istediğinizden emin misin?", MsgBoxStyle.YesNo, "EMİN MİSİN?")
             If msx = MsgBoxResult.Yes Then
                 silsorgu = "DELETE FROM kurumlar WHERE kod=? "
                 Dim komutsil As New OleDbCommand(silsorgu, geneldegiskenler.baglanti)
                 ' Deletes every row whose code equals the selected one.
-                komutsil.Parameters.AddWithValue("?", geneldegiskenler.veritablosukuruntanimlana.DefaultView(i)(0).ToString)
+                komutsil.Parameters.AddWithValue("?", geneldegiskenler.veritablosukurumtanimlama.DefaultView(i)(0).ToString)
                 geneldegiskenler.baglanti.Open()
                 komutsil.ExecuteNonQuery()
                 geneldegiskenler.baglanti.Close()

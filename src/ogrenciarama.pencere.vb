@@ -9,15 +9,15 @@ Partial Public Class ogrenciarama
         My.Computer.FileSystem.DeleteFile(basla.geneldegiskenler.yol + "/veriler\user.ogrenciaramaverisi")
         Dim acilacak As baslangic
 
-        Dim ayarlaricin列berikveri As New List(Of String)
-        ayarlaricin列berikveri.Add(DateTimePicker1.Text)
-        ayarlaricin列berikveri.Add(DateTimePicker2.Text)
+        Dim ayarlaricinyazilacakveri As New List(Of String)
+        ayarlaricinyazilacakveri.Add(DateTimePicker1.Text)
+        ayarlaricinyazilacakveri.Add(DateTimePicker2.Text)
 
         ' The file holds two lines, start date then end date, which Loaded reads back by index in
         ' that order.
         Dim veri_yaz1 As New System.IO.StreamWriter(basla.geneldegiskenler.yol + "/veriler\user.ogrenciaramaverisi")
-        For a = 0 To ayarlaricin列berikveri.Count - 1
-            veri_yaz1.WriteLine(ayarlaricin列berikveri(a))
+        For a = 0 To ayarlaricinyazilacakveri.Count - 1
+            veri_yaz1.WriteLine(ayarlaricinyazilacakveri(a))
         Next
         veri_yaz1.Close()
         acilacak = New baslangic

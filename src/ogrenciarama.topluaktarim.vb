@@ -203,16 +203,16 @@ Partial Public Class ogrenciarama
     Private Sub Button1_Click(sender As Object, e As RoutedEventArgs) Handles Button1.Click
         Dim alan As Rectangle
         alan = Windows.Forms.Screen.PrimaryScreen.Bounds
-        Dim aa As New System.Drawing.Size
-        aa.Width = alan.Width - 2
+        Dim boyut As New System.Drawing.Size
+        boyut.Width = alan.Width - 2
         ' The capture skips 65 pixels at the top and 42 at the bottom, and leaves out 2 pixels of
         ' width. Example: on a 1920x1080 screen this gives a 1918x973 image taken from y = 65.
-        aa.Height = alan.Height - 107
+        boyut.Height = alan.Height - 107
 
         Dim resim As New System.Drawing.Bitmap(alan.Width - 2, alan.Height - 107, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
 
         Dim screenGraph As Graphics = Graphics.FromImage(resim)
-        screenGraph.CopyFromScreen(0, 65, 0, 0, aa, CopyPixelOperation.SourceCopy)
+        screenGraph.CopyFromScreen(0, 65, 0, 0, boyut, CopyPixelOperation.SourceCopy)
 
         ' Each capture overwrites the previous Form1.jpg. Process.Start then opens it with the
         ' default program for .jpg files.

@@ -120,10 +120,10 @@ Partial Public Class ogrenciarama
         ' order. The print buttons only print once a row is selected.
         Dim Secili As Integer = DataGridView1.SelectedIndex
         Dim genislik As Double = ev.PageSettings.PrintableArea.Width
-        ' Not a page count: it is the table's row count plus the two header rows (5 and 6).
-        ' Vertical lines run 15 * pagecount down from row 5. For example, 3 exams give 5 rows,
+        ' The table's row count plus the two header rows (5 and 6).
+        ' Vertical lines run 15 * satirsay down from row 5. For example, 3 exams give 5 rows,
         ' from y 125 to 200, which is the bottom rule of the last exam row.
-        Dim pagecount As Integer = 2 + basla.geneldegiskenler.veritablosuogrenciarama.Rows.Count
+        Dim satirsay As Integer = 2 + basla.geneldegiskenler.veritablosuogrenciarama.Rows.Count
         Dim Printfont As New Font("verdana", 14, System.Drawing.FontStyle.Bold)
         Dim Printfont2 As New Font("Calibri", 8, System.Drawing.FontStyle.Regular)
         Dim patern As New Pen(Brushes.Black, 1.8)
@@ -293,44 +293,44 @@ Partial Public Class ogrenciarama
         'tabloyu çıkarıyor
 
 
-        ev.Graphics.DrawLine(patern, solbosluk, ustbosluk + satiraraligi * 5, solbosluk, ustbosluk + satiraraligi * 5 + 15 * pagecount)
+        ev.Graphics.DrawLine(patern, solbosluk, ustbosluk + satiraraligi * 5, solbosluk, ustbosluk + satiraraligi * 5 + 15 * satirsay)
         ' The literal 15 here must stay equal to satiraraligi, or the verticals stop short of or
         ' run past the horizontal rules.
-        ev.Graphics.DrawLine(patern, solbosluk + 110, ustbosluk + satiraraligi * 5, solbosluk + 110, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 185, ustbosluk + satiraraligi * 5, solbosluk + 185, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 305, ustbosluk + satiraraligi * 5, solbosluk + 305, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 380, ustbosluk + satiraraligi * 5, solbosluk + 380, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 455, ustbosluk + satiraraligi * 5, solbosluk + 455, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 530, ustbosluk + satiraraligi * 5, solbosluk + 530, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 605, ustbosluk + satiraraligi * 5, solbosluk + 605, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 680, ustbosluk + satiraraligi * 5, solbosluk + 680, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 755, ustbosluk + satiraraligi * 5, solbosluk + 755, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 830, ustbosluk + satiraraligi * 5, solbosluk + 830, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 890, ustbosluk + satiraraligi * 5, solbosluk + 890, ustbosluk + satiraraligi * 5 + 15 * pagecount)
-        ev.Graphics.DrawLine(patern, solbosluk + 1115, ustbosluk + satiraraligi * 5, solbosluk + 1115, ustbosluk + satiraraligi * 5 + 15 * pagecount)
+        ev.Graphics.DrawLine(patern, solbosluk + 110, ustbosluk + satiraraligi * 5, solbosluk + 110, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 185, ustbosluk + satiraraligi * 5, solbosluk + 185, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 305, ustbosluk + satiraraligi * 5, solbosluk + 305, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 380, ustbosluk + satiraraligi * 5, solbosluk + 380, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 455, ustbosluk + satiraraligi * 5, solbosluk + 455, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 530, ustbosluk + satiraraligi * 5, solbosluk + 530, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 605, ustbosluk + satiraraligi * 5, solbosluk + 605, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 680, ustbosluk + satiraraligi * 5, solbosluk + 680, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 755, ustbosluk + satiraraligi * 5, solbosluk + 755, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 830, ustbosluk + satiraraligi * 5, solbosluk + 830, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 890, ustbosluk + satiraraligi * 5, solbosluk + 890, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(patern, solbosluk + 1115, ustbosluk + satiraraligi * 5, solbosluk + 1115, ustbosluk + satiraraligi * 5 + 15 * satirsay)
 
         ' Sub-column dividers start at row 6 so they do not cut through the subject titles.
-        ' pagecount - 1 rows brings them to the same bottom: 140 + 15 * 4 = 200 for 3 exams.
-        ev.Graphics.DrawLine(patern, solbosluk + 305 + 20, ustbosluk + satiraraligi * 6, solbosluk + 305 + 20, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 305 + 40, ustbosluk + satiraraligi * 6, solbosluk + 305 + 40, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 380 + 20, ustbosluk + satiraraligi * 6, solbosluk + 380 + 20, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 380 + 40, ustbosluk + satiraraligi * 6, solbosluk + 380 + 40, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 455 + 20, ustbosluk + satiraraligi * 6, solbosluk + 455 + 20, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 455 + 40, ustbosluk + satiraraligi * 6, solbosluk + 455 + 40, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 530 + 20, ustbosluk + satiraraligi * 6, solbosluk + 530 + 20, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 530 + 40, ustbosluk + satiraraligi * 6, solbosluk + 530 + 40, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 605 + 20, ustbosluk + satiraraligi * 6, solbosluk + 605 + 20, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 605 + 40, ustbosluk + satiraraligi * 6, solbosluk + 605 + 40, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 680 + 20, ustbosluk + satiraraligi * 6, solbosluk + 680 + 20, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 680 + 40, ustbosluk + satiraraligi * 6, solbosluk + 680 + 40, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 755 + 20, ustbosluk + satiraraligi * 6, solbosluk + 755 + 20, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 755 + 40, ustbosluk + satiraraligi * 6, solbosluk + 755 + 40, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
+        ' satirsay - 1 rows brings them to the same bottom: 140 + 15 * 4 = 200 for 3 exams.
+        ev.Graphics.DrawLine(patern, solbosluk + 305 + 20, ustbosluk + satiraraligi * 6, solbosluk + 305 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 305 + 40, ustbosluk + satiraraligi * 6, solbosluk + 305 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 380 + 20, ustbosluk + satiraraligi * 6, solbosluk + 380 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 380 + 40, ustbosluk + satiraraligi * 6, solbosluk + 380 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 455 + 20, ustbosluk + satiraraligi * 6, solbosluk + 455 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 455 + 40, ustbosluk + satiraraligi * 6, solbosluk + 455 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 530 + 20, ustbosluk + satiraraligi * 6, solbosluk + 530 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 530 + 40, ustbosluk + satiraraligi * 6, solbosluk + 530 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 605 + 20, ustbosluk + satiraraligi * 6, solbosluk + 605 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 605 + 40, ustbosluk + satiraraligi * 6, solbosluk + 605 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 680 + 20, ustbosluk + satiraraligi * 6, solbosluk + 680 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 680 + 40, ustbosluk + satiraraligi * 6, solbosluk + 680 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 755 + 20, ustbosluk + satiraraligi * 6, solbosluk + 755 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 755 + 40, ustbosluk + satiraraligi * 6, solbosluk + 755 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
         ' The ranking block from 890 to 1115 is split at 931, 972, 1013 and 1064 into its five
         ' columns.
-        ev.Graphics.DrawLine(patern, solbosluk + 890 + 41, ustbosluk + satiraraligi * 6, solbosluk + 890 + 41, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 890 + 82, ustbosluk + satiraraligi * 6, solbosluk + 890 + 82, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 890 + 123, ustbosluk + satiraraligi * 6, solbosluk + 890 + 123, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
-        ev.Graphics.DrawLine(patern, solbosluk + 890 + 174, ustbosluk + satiraraligi * 6, solbosluk + 890 + 174, ustbosluk + satiraraligi * 6 + 15 * (pagecount - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 890 + 41, ustbosluk + satiraraligi * 6, solbosluk + 890 + 41, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 890 + 82, ustbosluk + satiraraligi * 6, solbosluk + 890 + 82, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 890 + 123, ustbosluk + satiraraligi * 6, solbosluk + 890 + 123, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(patern, solbosluk + 890 + 174, ustbosluk + satiraraligi * 6, solbosluk + 890 + 174, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
         Printfont.Dispose()
         Printfont2.Dispose()
         patern.Dispose()

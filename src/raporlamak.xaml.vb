@@ -78,8 +78,8 @@ Public Class raporlamak
     ''' Closing this window always shows a new baslangic window.
     ''' </summary>
     Private Sub raporlamak_Closed(sender As Object, e As EventArgs) Handles Me.Closed
-        Dim a As New baslangic
-        a.Show()
+        Dim pencere As New baslangic
+        pencere.Show()
     End Sub
 
     ''' <summary>
@@ -379,7 +379,7 @@ Public Class raporlamak
                 End While
                 geneldegiskenler.baglanti.Close()
 
-                Dim hedefDosya As String = geneldegiskenler.yol & "/veriler\Rapor1.xlsx"
+                Dim sablondosya As String = geneldegiskenler.yol & "/veriler\Rapor1.xlsx"
 
 
                 Try
@@ -389,7 +389,7 @@ Public Class raporlamak
                     If My.Computer.FileSystem.FileExists(geneldegiskenler.yol & "/veriler\myRapor1.xlsx") Then
                         My.Computer.FileSystem.DeleteFile(geneldegiskenler.yol & "/veriler\myRapor1.xlsx")
                     End If
-                    My.Computer.FileSystem.CopyFile(hedefDosya, geneldegiskenler.yol & "/veriler\myRapor1.xlsx")
+                    My.Computer.FileSystem.CopyFile(sablondosya, geneldegiskenler.yol & "/veriler\myRapor1.xlsx")
                 Catch ex As Exception
 
                 End Try
@@ -501,7 +501,7 @@ Public Class raporlamak
     ''' </summary>
     Private Sub Timer1_Tick(sender As Object, e As EventArgs)
         Timer1.Stop()
-        Dim depokopya As String = geneldegiskenler.yol & "/veriler\okulsinavbilgileri.xlsx"
+        Dim sablondosya As String = geneldegiskenler.yol & "/veriler\okulsinavbilgileri.xlsx"
         ' The template is copied so it stays untouched. The old copy is deleted first because
         ' CopyFile without overwrite throws when the target exists. If the delete or the copy
         ' fails, the report stops and the window is enabled again.
@@ -509,7 +509,7 @@ Public Class raporlamak
             If My.Computer.FileSystem.FileExists(geneldegiskenler.yol & "/veriler\okulRapor.xlsx") Then
                 My.Computer.FileSystem.DeleteFile(geneldegiskenler.yol & "/veriler\okulRapor.xlsx")
             End If
-            My.Computer.FileSystem.CopyFile(depokopya, geneldegiskenler.yol & "/veriler\okulRapor.xlsx")
+            My.Computer.FileSystem.CopyFile(sablondosya, geneldegiskenler.yol & "/veriler\okulRapor.xlsx")
         Catch ex As Exception
             MsgBox("EXCEL DOSYASI AÇIKSA KAPATIP TEKRAR DENEYİNİZ." & vbCr & ex.Message, MsgBoxStyle.Exclamation, "HATA")
             Me.IsEnabled = True
@@ -522,7 +522,7 @@ Public Class raporlamak
         End If
         xlkitap = xluygulama.Workbooks.Open(geneldegiskenler.yol & "/veriler\okulRapor.xlsx")
         xlsayfa = xlkitap.Sheets("Sayfa1")
-        Dim kopyalisteir1 As New List(Of ogrenci)
+        Dim sinavagirenogrenciler As New List(Of ogrenci)
         Dim geciciogrenci As New ogrenci
         ' Entrants are the in-memory depo rows whose column 0 matches the exam name, ignoring
         ' case. A blank score becomes 0, so that student ranks last and lowers the school's
@@ -537,19 +537,19 @@ Public Class raporlamak
                 Else
                     yenistudent.puan = Convert.ToDouble(geneldegiskenler.depo.Rows(i).Item(28).ToString)
                 End If
-                kopyalisteir1.Add(yenistudent)
+                sinavagirenogrenciler.Add(yenistudent)
             End If
         Next
         ' This exchange sort puts scores in descending order; afterwards the first pay entries
         ' form the top slice.
-        If kopyalisteir1.Count > 1 Then
-            For a = 0 To kopyalisteir1.Count - 2
-                For b = a + 1 To kopyalisteir1.Count - 1
+        If sinavagirenogrenciler.Count > 1 Then
+            For a = 0 To sinavagirenogrenciler.Count - 2
+                For b = a + 1 To sinavagirenogrenciler.Count - 1
 
-                    If kopyalisteir1(b).puan > kopyalisteir1(a).puan Then
-                        geciciogrenci = kopyalisteir1(a)
-                        kopyalisteir1(a) = kopyalisteir1(b)
-                        kopyalisteir1(b) = geciciogrenci
+                    If sinavagirenogrenciler(b).puan > sinavagirenogrenciler(a).puan Then
+                        geciciogrenci = sinavagirenogrenciler(a)
+                        sinavagirenogrenciler(a) = sinavagirenogrenciler(b)
+                        sinavagirenogrenciler(b) = geciciogrenci
                     End If
                 Next
             Next
@@ -561,8 +561,8 @@ Public Class raporlamak
         ' the school code. Both sides are uppercased, so the match ignores case.
         For i = 0 To okullistesi.Count - 1
             Dim okulsayim As Integer = 0
-            For j = 0 To kopyalisteir1.Count - 1
-                If kopyalisteir1.Item(j).kurum = okullistesi(i).okulkodu Then
+            For j = 0 To sinavagirenogrenciler.Count - 1
+                If sinavagirenogrenciler.Item(j).kurum = okullistesi(i).okulkodu Then
                     okulsayim = okulsayim + 1
                 End If
             Next
@@ -652,16 +652,16 @@ Public Class raporlamak
             Dim yuzdeondakisayi As Integer = 0
             ' When the top slice is at least as large as the entrant list, every entrant counts as
             ' being in it.
-            If pay < kopyalisteir1.Count Then
+            If pay < sinavagirenogrenciler.Count Then
                 For d = 0 To pay - 1
-                    If kopyalisteir1.Item(d).kurum = sinavagirenokullistesi(a).okulkodu Then
+                    If sinavagirenogrenciler.Item(d).kurum = sinavagirenokullistesi(a).okulkodu Then
                         yuzdeondakisayi += 1
                     End If
                 Next
             Else
 
-                For d = 0 To kopyalisteir1.Count - 1
-                    If kopyalisteir1.Item(d).kurum = sinavagirenokullistesi(a).okulkodu Then
+                For d = 0 To sinavagirenogrenciler.Count - 1
+                    If sinavagirenogrenciler.Item(d).kurum = sinavagirenokullistesi(a).okulkodu Then
                         yuzdeondakisayi += 1
                     End If
                 Next
@@ -674,9 +674,9 @@ Public Class raporlamak
             ' a school with 40 registered students give 15.
             sinavagirenokullistesi(a).yuzdeonogrenciyuzdesi = (yuzdeondakisayi / sinavagirenokullistesi(a).ogrencisayisi) * 100
             kurumpuantoplami = 0
-            For x = 0 To kopyalisteir1.Count - 1
-                If kopyalisteir1.Item(x).kurum = sinavagirenokullistesi(a).okulkodu Then
-                    kurumpuantoplami = kurumpuantoplami + kopyalisteir1.Item(x).puan
+            For x = 0 To sinavagirenogrenciler.Count - 1
+                If sinavagirenogrenciler.Item(x).kurum = sinavagirenokullistesi(a).okulkodu Then
+                    kurumpuantoplami = kurumpuantoplami + sinavagirenogrenciler.Item(x).puan
                 End If
             Next
             ' Blank scores were stored as 0, so this is the total over all entrants divided by the
@@ -1300,7 +1300,7 @@ Public Class raporlamak
         Dim dosyaadi As String = ""
         Dim secilikurumindexi As Integer = kurumkodu2.SelectedIndex
         Dim secilikurumindexi2 As Integer = kurumkodu3.SelectedIndex
-        Dim secilimkodu As String = ""
+        Dim secilikurumadi As String = ""
         Dim secilisinifduzeyi As String = ""
         Dim subeler As New List(Of kurumdakisubeler)
         ' Panel3's reports read Panel3's institution and grade, and Panel4's reports Panel4's.
@@ -1447,7 +1447,7 @@ Public Class raporlamak
             okuma = komut.ExecuteReader
             While okuma.Read
                 If okuma.Item(0).ToString = geneldegiskenler.kurumlarliste(secilikurumindexi).kurumkodu Then
-                    secilimkodu = okuma.Item(1).ToString
+                    secilikurumadi = okuma.Item(1).ToString
 
                 End If
 
@@ -1457,7 +1457,7 @@ Public Class raporlamak
             ' ActiveWorkbook is the workbook just opened above. Opening another workbook before
             ' these writes would send them there instead.
             xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(3, 2) = geneldegiskenler.kurumlarliste(secilikurumindexi).kurumkodu
-            xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(4, 2) = secilimkodu
+            xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(4, 2) = secilikurumadi
             xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(5, 2) = sinifduzeyi2.Text
             If subekarsilastirmacinsi = "Net" Then
                 xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(6, 2) = "YAPILAN TÜM SINAVLARIN NET ORTALAMALARI"
@@ -1549,7 +1549,7 @@ Public Class raporlamak
             okuma = komut.ExecuteReader
             While okuma.Read
                 If okuma.Item(0).ToString = geneldegiskenler.kurumlarliste(secilikurumindexi2).kurumkodu Then
-                    secilimkodu = okuma.Item(1).ToString
+                    secilikurumadi = okuma.Item(1).ToString
 
                 End If
 
@@ -1557,7 +1557,7 @@ Public Class raporlamak
             geneldegiskenler.baglanti.Close()
 
             xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(3, 2) = geneldegiskenler.kurumlarliste(secilikurumindexi2).kurumkodu
-            xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(4, 2) = secilimkodu
+            xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(4, 2) = secilikurumadi
             xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(5, 2) = sinifduzeyi3.Text
             xluygulama.ActiveWorkbook.Worksheets.Item(1).Cells(6, 2) = sinavsec2.Text.ToUpper
             For i = 0 To subeler.Count - 1

@@ -3,7 +3,7 @@ Class sinavyuklemeform
     Dim komut As OleDbCommand
     Private timer As System.Windows.Threading.DispatcherTimer
     Dim artis As Double = 0
-    Dim sorgu2 As Boolean = False
+    Dim ogrencikayitli As Boolean = False
     Dim hatavarmi As Boolean = False
     Dim veriliste As New List(Of sinavsatir)
     Dim birebiraynıveriler As Integer = 0
@@ -114,7 +114,7 @@ Class sinavyuklemeform
         Dim devamedilsinmi As Boolean = False
         sinavdaogrencivarmi = False
         hatavarmi = False
-        sorgu2 = False
+        ogrencikayitli = False
         Dim sorgu1 As String = "select * from depo"
         komut = New OleDbCommand(sorgu1, geneldegiskenler.baglanti)
         Dim okuyucu As OleDbDataReader
@@ -160,22 +160,22 @@ Class sinavyuklemeform
         ' is rejected. Otherwise the student must appear in the registered list.
         If devamedilsinmi = False Then
             If sinavdaogrencivarmi = False Then
-                Dim ogrencino, ogrencisinif As String
-                ogrencino = veriliste.Item(a).veri(2).ToString.ToUpper
+                Dim ogrenciadi, ogrencisinif As String
+                ogrenciadi = veriliste.Item(a).veri(2).ToString.ToUpper
                 ogrencisinif = veriliste.Item(a).veri(3).ToString.ToUpper
                 ' A student matches on number and institution code. The stored name and class then
                 ' replace the values from the sheet.
                 For i = 0 To geneldegiskenler.ogrenciler.Count - 1 Step 1
                     If geneldegiskenler.ogrenciler(i).numara = veriliste.Item(a).veri(1).ToString.ToUpper Then
                         If geneldegiskenler.ogrenciler(i).kurum = veriliste.Item(a).veri(0).ToString.ToUpper Then
-                            ogrencino = geneldegiskenler.ogrenciler(i).isim
+                            ogrenciadi = geneldegiskenler.ogrenciler(i).isim
                             ogrencisinif = geneldegiskenler.ogrenciler(i).sinif
-                            sorgu2 = True
+                            ogrencikayitli = True
                             Exit For
                         End If
                     End If
                 Next
-                If sorgu2 = True Then
+                If ogrencikayitli = True Then
                     Dim komut As New OleDbCommand
                     ' OLE DB matches ? placeholders by position and ignores the parameter names.
                     ' The 7 fixed values, 27 loop values (4 to 30) and the class level make the 35
@@ -190,7 +190,7 @@ Class sinavyuklemeform
                     komut2.Parameters.AddWithValue("@sinavyayini", yayin.Text.ToUpper)
                     komut2.Parameters.AddWithValue("@kod", veriliste.Item(a).veri(0).ToString.ToUpper)
                     komut2.Parameters.AddWithValue("@numarasi", veriliste.Item(a).veri(1).ToString.ToUpper)
-                    komut2.Parameters.AddWithValue("@adisoyadi", ogrencino)
+                    komut2.Parameters.AddWithValue("@adisoyadi", ogrenciadi)
                     komut2.Parameters.AddWithValue("@sinifi", ogrencisinif)
                     For i = 4 To 30 Step 1
                         komut2.Parameters.AddWithValue("@veri" & i.ToString, veriliste.Item(a).veri(i).ToString.ToUpper)
