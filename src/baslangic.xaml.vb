@@ -78,22 +78,21 @@ Public Class baslangic
         Me.Close()
     End Sub
     Private Sub hakkiac()
-        ' 0 is Visibility.Visible and 1 is Visibility.Hidden. Hidden keeps the layout space but is
-        ' neither drawn nor clickable.
-        hakki1.Visibility = 0
-        hakki3.Visibility = 0
-        hakki4.Visibility = 0
-        guncellemetext.Visibility = 0
+        ' Hidden keeps the layout space but is neither drawn nor clickable.
+        hakki1.Visibility = Visibility.Visible
+        hakki3.Visibility = Visibility.Visible
+        hakki4.Visibility = Visibility.Visible
+        guncellemetext.Visibility = Visibility.Visible
 
-        guncellemeler.Visibility = 0
+        guncellemeler.Visibility = Visibility.Visible
     End Sub
     Private Sub hakkikapat()
-        hakki1.Visibility = 1
-        hakki3.Visibility = 1
-        hakki4.Visibility = 1
-        guncellemetext.Visibility = 1
+        hakki1.Visibility = Visibility.Hidden
+        hakki3.Visibility = Visibility.Hidden
+        hakki4.Visibility = Visibility.Hidden
+        guncellemetext.Visibility = Visibility.Hidden
 
-        guncellemeler.Visibility = 1
+        guncellemeler.Visibility = Visibility.Hidden
     End Sub
     Private Sub baslik_MouseUp(sender As Object, e As Input.MouseButtonEventArgs) Handles baslik.MouseUp, meblogo.MouseUp, hopologo.MouseUp, avlogo.MouseUp
         ' Only hakki1 is checked, which works because hakkiac and hakkikapat always switch every

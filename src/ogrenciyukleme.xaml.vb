@@ -264,17 +264,16 @@ Public Class ogrenciyukleme
                     bar.Value = 0
                     Exit Sub
                 End If
-                ' Every character after the slash must be one of the 29 uppercase Turkish letters
-                ' in harfler, and the loop bound matches that length. When nothing follows the
-                ' slash there is nothing to check here, and the class still has to match a
-                ' registered one below.
+                ' Every character after the slash must be one of the uppercase Turkish letters in
+                ' harfler. When nothing follows the slash there is nothing to check here, and the
+                ' class still has to match a registered one below.
                 If taksimformatauygunmu = True Then
                     Dim harfler As String = "ABCÇDEFGĞHIİJKLMNOÖPRSŞTUÜVYZ"
                     If satirlar(a).veri(2).ToUpper.Substring(1, 1) = "/" Then
                         For c = 2 To satirlar(a).veri(2).Length - 1
                             Dim varmi As Boolean = False
                             Dim sira As Integer = 0
-                            While sira < 29
+                            While sira < harfler.Length
                                 If satirlar(a).veri(2).ToUpper.Chars(c) = harfler.Chars(sira) Then
                                     varmi = True
                                 End If
@@ -289,7 +288,7 @@ Public Class ogrenciyukleme
                         For c = 3 To satirlar(a).veri(2).Length - 1
                             Dim varmi As Boolean = False
                             Dim sira As Integer = 0
-                            While sira < 29
+                            While sira < harfler.Length
                                 If satirlar(a).veri(2).ToUpper.Chars(c) = harfler.Chars(sira) Then
                                     varmi = True
                                 End If

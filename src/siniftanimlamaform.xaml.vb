@@ -69,12 +69,10 @@ Class siniftanimlamaform
             If sogukontrol = 1 Then
                 MsgBox("Bu kurum koduna tanımlı aynı isimli başka bir sınıf mevcuttur.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "KAYIT MEVCUT")
             Else
-                ' There are 29 allowed letters, which the inner loop's 0 To 28 range covers. Keep
-                ' that bound in step with this string.
                 Dim listebirincihars As String = "ABCÇDEFGĞHIİJKLMNOÖPRSŞTUÜVYZ"
                 For i As Integer = 0 To sube.Text.Length - 1 '--------------Şube Girişinin Uygunluğunu Test Ediliyor----------------
                     Dim dongucikiskontrolu As Boolean = False
-                    For k As Integer = 0 To 28
+                    For k As Integer = 0 To listebirincihars.Length - 1
                         If sube.Text.ToUpper()(i) = listebirincihars(k) Then
                             dongucikiskontrolu = True
                         End If
