@@ -343,7 +343,7 @@ Public Class basla
         geneldegiskenler.kurumlarliste.Clear()
         geneldegiskenler.ogrenciler.Clear()
 
-        Dim komut As OleDbCommand = New OleDbCommand
+        Dim komut As OleDbCommand
 
         Dim sorgu As String = "select * from sinavlar"
         komut = New OleDbCommand(sorgu, geneldegiskenler.baglanti)
@@ -450,9 +450,7 @@ Public Class basla
 
     End Sub
     Private Function zaman(ByVal veri As String) As DateTime
-        Dim tarix As DateTime = DateTime.Parse(veri)
-
-        Return tarix
+        Return DateTime.Parse(veri)
     End Function
     Private Sub hostyukle(ByVal dosya As String)
 

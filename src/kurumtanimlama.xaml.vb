@@ -73,10 +73,7 @@ Public Class kurumtanimlama
             If kayitvar = 1 Then
                 MsgBox("Bu kurum kodu mevcuttur.", MsgBoxStyle.Exclamation, "KAYIT MEVCUT")
             Else
-                Dim komut As New OleDbCommand
                 Dim yenikayit As String = "INSERT INTO kurumlar(kod,kurumadi) VALUES(?,?)"
-                komut.Connection = geneldegiskenler.baglanti
-                komut.CommandText = yenikayit
                 geneldegiskenler.baglanti.Open()
                 Dim veriekle1 As New OleDbCommand(yenikayit, geneldegiskenler.baglanti)
                 ' OLE DB binds parameters by position, so they must be added in placeholder order:

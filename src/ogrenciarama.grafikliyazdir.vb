@@ -13,7 +13,6 @@ Partial Public Class ogrenciarama
         Dim font1 As System.Drawing.Font
         Dim font2 As System.Drawing.Font
         Dim cizgi As System.Drawing.Pen
-        Dim genislik As Double = ev.PageSettings.PrintableArea.Width
         ' Counts two heading rows (subject titles, then D/Y/N) plus one row per exam. This sets
         ' how far the vertical rules reach.
         Dim satirsay As Integer = 2 + basla.geneldegiskenler.veritablosuogrenciarama.Rows.Count

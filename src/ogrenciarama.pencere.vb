@@ -107,8 +107,7 @@ Partial Public Class ogrenciarama
     ''' Date.Parse follows the current culture and throws on unreadable text.
     ''' </summary>
     Private Function zaman(ByVal veri As String) As Date
-        Dim zaman1 As Date = Date.Parse(veri)
-        Return zaman1
+        Return Date.Parse(veri)
     End Function
 
     Private Sub kaydet_Click(sender As Object, e As RoutedEventArgs)

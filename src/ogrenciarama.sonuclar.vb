@@ -415,7 +415,7 @@ Partial Public Class ogrenciarama
     Private timer As DispatcherTimer
     Private Sub timer_Tick(sender As Object, e As EventArgs)
         'timer durdurma
-        timer.[Stop]()
+        timer.Stop()
         DataGridView2.Columns(0).Width = 40
         DataGridView2.Columns(1).Width = 235
         DataGridView2.Columns(2).Width = 65
@@ -455,11 +455,9 @@ Partial Public Class ogrenciarama
             b = 0
 
             Try
-                Dim hatahatase As Boolean
                 ' Each export overwrites the previous copy of the template. When deleting or
                 ' copying fails, the export stops before Open and the window is enabled again.
-                hatahatase = My.Computer.FileSystem.FileExists(basla.geneldegiskenler.yol + "/veriler\myexcel.xlsx")
-                If hatahatase = True Then
+                If My.Computer.FileSystem.FileExists(basla.geneldegiskenler.yol + "/veriler\myexcel.xlsx") Then
                     My.Computer.FileSystem.DeleteFile(basla.geneldegiskenler.yol + "/veriler\myexcel.xlsx")
                 End If
                 My.Computer.FileSystem.CopyFile(basla.geneldegiskenler.yol + "/veriler\ogrencisinavbilgileri.xlsx", basla.geneldegiskenler.yol + "/veriler\myexcel.xlsx")
@@ -538,9 +536,7 @@ Partial Public Class ogrenciarama
             b = 0
 
             Try
-                Dim hatahatase As Boolean
-                hatahatase = My.Computer.FileSystem.FileExists(basla.geneldegiskenler.yol + "/veriler\myexcel1.xlsx")
-                If hatahatase = True Then
+                If My.Computer.FileSystem.FileExists(basla.geneldegiskenler.yol + "/veriler\myexcel1.xlsx") Then
                     My.Computer.FileSystem.DeleteFile(basla.geneldegiskenler.yol + "/veriler\myexcel1.xlsx")
                 End If
                 My.Computer.FileSystem.CopyFile(basla.geneldegiskenler.yol + "/veriler\ogrencisinavbilgileri1.xlsx", basla.geneldegiskenler.yol + "/veriler\myexcel1.xlsx")

@@ -19,7 +19,7 @@ Partial Public Class ogrenciarama
         End If
 
         okuldakiogrencinumaralari.Clear()
-        Dim vt, kom As String
+        Dim vt As String
         Dim oku As OleDbDataReader
         Dim kodlasorgula As Boolean = False
         Dim secilenkurumkodu As String = ""
@@ -28,7 +28,6 @@ Partial Public Class ogrenciarama
         ' instead of Timer2_Tick.
         If kurumkodu.Text = "TÜM KURUMLARDA SORGULA" Then
 
-            Dim secilid As Integer = kurumkodu.SelectedIndex
             vt = "select kod,numarasi,sinifi from ogrenciler ORDER BY sinifi DESC, numarasi DESC"
         Else
             Dim secilid As Integer = kurumkodu.SelectedIndex
@@ -122,7 +121,7 @@ Partial Public Class ogrenciarama
         ' must line up with geneldegiskenler.kurumlarliste.
         sinifsec.Items.Clear()
         If Not secilenokulinindexi = kurumkodu.Items.Count - 1 Then
-            Dim vt, kom As String
+            Dim vt As String
             Dim oku As OleDbDataReader
 
             vt = "select * from siniflar"
@@ -153,7 +152,7 @@ Partial Public Class ogrenciarama
         End If
         Dim secilenokulinindexi As Integer = kurumkodu.SelectedIndex
         okuldakiogrencinumaralari.Clear()
-        Dim vt, kom As String
+        Dim vt As String
         Dim oku As OleDbDataReader
 
         ' The columns are read by position: 0 is the school code and 2 is the student number.
@@ -235,7 +234,7 @@ Partial Public Class ogrenciarama
         Dim secilenokulinindexi As Integer = kurumkodu.SelectedIndex
 
         okuldakiogrencinumaralari.Clear()
-        Dim vt, kom As String
+        Dim vt As String
         Dim oku As OleDbDataReader
 
         vt = "select * from ogrenciler"

@@ -119,7 +119,6 @@ Partial Public Class ogrenciarama
         ' DefaultView(Secili) takes the row at the grid's selected position, in the grid's sort
         ' order. The print buttons only print once a row is selected.
         Dim Secili As Integer = DataGridView1.SelectedIndex
-        Dim genislik As Double = ev.PageSettings.PrintableArea.Width
         ' The table's row count plus the two header rows (5 and 6).
         ' Vertical lines run 15 * satirsay down from row 5. For example, 3 exams give 5 rows,
         ' from y 125 to 200, which is the bottom rule of the last exam row.

@@ -409,11 +409,8 @@ Public Class ogrenciyukleme
                         End While
                         basla.geneldegiskenler.baglanti.Close()
                         If Not ikincikontrol Then
-                            Dim cmd3 As New OleDbCommand
                             Dim query As String
                             query = "INSERT INTO ogrenciler(kod,sinifi,numarasi,adisoyadi) VALUES(?,?,?,?)"
-                            cmd3.Connection = basla.geneldegiskenler.baglanti
-                            cmd3.CommandText = query
                             basla.geneldegiskenler.baglanti.Open()
 
 
@@ -477,14 +474,11 @@ Public Class ogrenciyukleme
             If sonuc = 1 Then
                 MsgBox("Bu kurumda aynı numaraya sahip başka bir öğrenci var.", MsgBoxStyle.Exclamation, "KAYIT MEVCUT")
             Else
-                Dim cmd3 As New OleDbCommand
                 Dim query As String
                 query = "INSERT INTO ogrenciler(kod,sinifi,numarasi,adisoyadi) VALUES(?,?,?,?)"
 
 
 
-                cmd3.Connection = basla.geneldegiskenler.baglanti
-                cmd3.CommandText = query
                 basla.geneldegiskenler.baglanti.Open()
 
 

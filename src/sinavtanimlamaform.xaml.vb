@@ -66,11 +66,8 @@ Public Class sinavtanimlamaform
             Exit Sub
         End If
 
-        Dim komut As New OleDbCommand
         Dim komutcumlesi As String = "INSERT INTO sinavlar(sinavadi,sinavtarihi,sinavyayini,kurumkodu,sinifseviye) VALUES(?,?,?,?,?)"
 
-        komut.Connection = geneldegiskenler.baglanti
-        komut.CommandText = komutcumlesi
         geneldegiskenler.baglanti.Open()
         ' OLE DB binds "?" markers by position and ignores parameter names, so the AddWithValue
         ' calls must follow the column order of the statement.

@@ -133,7 +133,7 @@ Class sinavyuklemeform
                 If i = 3 Then
                     Continue For
                 End If
-                If veriliste.Item(a).veri(i).ToString.ToUpper <> okuyucu.Item(i + 3).ToString.ToUpper Then
+                If veriliste.Item(a).veri(i).ToUpper <> okuyucu.Item(i + 3).ToString.ToUpper Then
                     Exit For
                 End If
                 ' This is reached only when all 29 compared fields match, so devamedilsinmi marks
@@ -144,8 +144,8 @@ Class sinavyuklemeform
             Next
             ' This finds a stored row for the same exam, institution code and student number.
             If okuyucu.Item(0).ToString = sinavlar.Text.ToUpper Then
-                If okuyucu.Item(3).ToString = veriliste.Item(a).veri(0).ToString.ToUpper Then
-                    If okuyucu.Item(4).ToString = veriliste.Item(a).veri(1).ToString.ToUpper Then
+                If okuyucu.Item(3).ToString = veriliste.Item(a).veri(0).ToUpper Then
+                    If okuyucu.Item(4).ToString = veriliste.Item(a).veri(1).ToUpper Then
                         sinavdaogrencivarmi = True
                     End If
                 End If
@@ -161,13 +161,13 @@ Class sinavyuklemeform
         If devamedilsinmi = False Then
             If sinavdaogrencivarmi = False Then
                 Dim ogrenciadi, ogrencisinif As String
-                ogrenciadi = veriliste.Item(a).veri(2).ToString.ToUpper
-                ogrencisinif = veriliste.Item(a).veri(3).ToString.ToUpper
+                ogrenciadi = veriliste.Item(a).veri(2).ToUpper
+                ogrencisinif = veriliste.Item(a).veri(3).ToUpper
                 ' A student matches on number and institution code. The stored name and class then
                 ' replace the values from the sheet.
                 For i = 0 To geneldegiskenler.ogrenciler.Count - 1 Step 1
-                    If geneldegiskenler.ogrenciler(i).numara = veriliste.Item(a).veri(1).ToString.ToUpper Then
-                        If geneldegiskenler.ogrenciler(i).kurum = veriliste.Item(a).veri(0).ToString.ToUpper Then
+                    If geneldegiskenler.ogrenciler(i).numara = veriliste.Item(a).veri(1).ToUpper Then
+                        If geneldegiskenler.ogrenciler(i).kurum = veriliste.Item(a).veri(0).ToUpper Then
                             ogrenciadi = geneldegiskenler.ogrenciler(i).isim
                             ogrencisinif = geneldegiskenler.ogrenciler(i).sinif
                             ogrencikayitli = True
@@ -176,24 +176,21 @@ Class sinavyuklemeform
                     End If
                 Next
                 If ogrencikayitli = True Then
-                    Dim komut As New OleDbCommand
                     ' OLE DB matches ? placeholders by position and ignores the parameter names.
                     ' The 7 fixed values, 27 loop values (4 to 30) and the class level make the 35
                     ' values, in the same order as this column list.
                     Dim sorgu As String = "INSERT INTO depo(sinavadi,sinavtarihi,sinavyayini,kod,numarasi,adisoyadi,sinifi,turkced,turkcey,turkcen,sosd,sosy,sosn,dind,diny,dinn,ingd,ingy,ingn,matd,maty,matn,fend,feny,fenn,tod,toy,ton,lgs,dereces,dereceo,dereceilce,dereceil,dereceg,sinifseviye) VALUES(?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
-                    komut.Connection = geneldegiskenler.baglanti
-                    komut.CommandText = sorgu
                     geneldegiskenler.baglanti.Open()
                     Dim komut2 As New OleDbCommand(sorgu, geneldegiskenler.baglanti)
                     komut2.Parameters.AddWithValue("@sinavadi", sinavlar.Text.ToUpper)
-                    komut2.Parameters.AddWithValue("@sinavtarihi", sinavtarihi.Text.ToString.ToUpper)
+                    komut2.Parameters.AddWithValue("@sinavtarihi", sinavtarihi.Text.ToUpper)
                     komut2.Parameters.AddWithValue("@sinavyayini", yayin.Text.ToUpper)
-                    komut2.Parameters.AddWithValue("@kod", veriliste.Item(a).veri(0).ToString.ToUpper)
-                    komut2.Parameters.AddWithValue("@numarasi", veriliste.Item(a).veri(1).ToString.ToUpper)
+                    komut2.Parameters.AddWithValue("@kod", veriliste.Item(a).veri(0).ToUpper)
+                    komut2.Parameters.AddWithValue("@numarasi", veriliste.Item(a).veri(1).ToUpper)
                     komut2.Parameters.AddWithValue("@adisoyadi", ogrenciadi)
                     komut2.Parameters.AddWithValue("@sinifi", ogrencisinif)
                     For i = 4 To 30 Step 1
-                        komut2.Parameters.AddWithValue("@veri" & i.ToString, veriliste.Item(a).veri(i).ToString.ToUpper)
+                        komut2.Parameters.AddWithValue("@veri" & i.ToString, veriliste.Item(a).veri(i).ToUpper)
                     Next
                     komut2.Parameters.AddWithValue("@sinifseviye", sinifduzeyi.Text.ToUpper)
                     komut2.ExecuteNonQuery()
@@ -202,14 +199,14 @@ Class sinavyuklemeform
 
                 Else
                     hatavarmi = True
-                    MsgBox(veriliste.Item(a).veri(0).ToString.ToUpper & Chr(13) & veriliste.Item(a).veri(1).ToString.ToUpper & Chr(13) & veriliste.Item(a).veri(2).ToString.ToUpper & Chr(13) & veriliste.Item(a).veri(3).ToString.ToUpper & Chr(13) & "YUKARIDA BİLGİLERİ BULUNAN ÖĞRENCİ PROGRAMA KAYITLI DEĞİLDİR." & Chr(13) & "LÜTFEN ÖĞRENCİYİ PROGRAMA KAYDEDİP TEKRAR DENEYİNİZ.")
+                    MsgBox(veriliste.Item(a).veri(0).ToUpper & Chr(13) & veriliste.Item(a).veri(1).ToUpper & Chr(13) & veriliste.Item(a).veri(2).ToUpper & Chr(13) & veriliste.Item(a).veri(3).ToUpper & Chr(13) & "YUKARIDA BİLGİLERİ BULUNAN ÖĞRENCİ PROGRAMA KAYITLI DEĞİLDİR." & Chr(13) & "LÜTFEN ÖĞRENCİYİ PROGRAMA KAYDEDİP TEKRAR DENEYİNİZ.")
                     a = sayi - 1
                 End If
 
 
             Else
                 hatavarmi = True
-                MsgBox(veriliste.Item(a).veri(0).ToString.ToUpper & Chr(13) & veriliste.Item(a).veri(1).ToString.ToUpper & Chr(13) & veriliste.Item(a).veri(2).ToString.ToUpper & Chr(13) & veriliste.Item(a).veri(3).ToString.ToUpper & Chr(13) & "YUKARIDA BİLGİLERİ BULUNAN ÖĞRENCİYE BU SINAV İÇİN FARKLI BİR BİLGİ GİRİŞİ YAPILMIŞ." & Chr(13) & "AYNI ÖĞRENCİYE AYNI SINAV İÇİN FARKLI İKİ VERİ GİRİŞİ YAPILAMAZ" & Chr(13) & "LÜTFEN DOĞRU SINAVA AİT VERİLERİ GİRDİĞİNİZDEN EMİN OLUNUZ.")
+                MsgBox(veriliste.Item(a).veri(0).ToUpper & Chr(13) & veriliste.Item(a).veri(1).ToUpper & Chr(13) & veriliste.Item(a).veri(2).ToUpper & Chr(13) & veriliste.Item(a).veri(3).ToUpper & Chr(13) & "YUKARIDA BİLGİLERİ BULUNAN ÖĞRENCİYE BU SINAV İÇİN FARKLI BİR BİLGİ GİRİŞİ YAPILMIŞ." & Chr(13) & "AYNI ÖĞRENCİYE AYNI SINAV İÇİN FARKLI İKİ VERİ GİRİŞİ YAPILAMAZ" & Chr(13) & "LÜTFEN DOĞRU SINAVA AİT VERİLERİ GİRDİĞİNİZDEN EMİN OLUNUZ.")
                 a = sayi - 1
             End If
         Else

@@ -83,22 +83,19 @@ Class siniftanimlamaform
                     End If
                 Next
                 If onaylama = True Then
-                    Dim komut As New OleDb.OleDbCommand
                     Dim kayit As String = "INSERT INTO siniflar(kod,sinifadi) VALUES(?,?)"
-                    komut.Connection = geneldegiskenler.baglanti
-                    komut.CommandText = kayit
                     geneldegiskenler.baglanti.Open()
                     Dim komut2 As New OleDb.OleDbCommand(kayit, geneldegiskenler.baglanti)
                     ' OLE DB parameters are matched by position to the ? marks, not by name, so
                     ' add them in the column order of the INSERT.
-                    komut2.Parameters.AddWithValue("@kod", kurumkodu.Text.ToString.ToUpper)
-                    komut2.Parameters.AddWithValue("@sinifadi", guncelsinif.ToString.ToUpper)
+                    komut2.Parameters.AddWithValue("@kod", kurumkodu.Text.ToUpper)
+                    komut2.Parameters.AddWithValue("@sinifadi", guncelsinif.ToUpper)
                     komut2.ExecuteNonQuery()
                     ' The connection must be closed before listeyidoldur, because it calls Open
                     ' again and Open throws if the connection is already open.
                     geneldegiskenler.baglanti.Close()
                     listeyidoldur()
-                    MsgBox(kurumkodu.Text.ToString.ToUpper & vbCr & guncelsinif.ToString.ToUpper & vbCr & "YUKARIDA BİLGİLERİ VERİLEN SINIF BAŞARIYLA EKLENDİ.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "BAŞARILI")
+                    MsgBox(kurumkodu.Text.ToUpper & vbCr & guncelsinif.ToUpper & vbCr & "YUKARIDA BİLGİLERİ VERİLEN SINIF BAŞARIYLA EKLENDİ.", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "BAŞARILI")
                 Else
                     MsgBox("SINIFINDAKİ HARFLER FORMATA UYGUN DEĞİL." & vbCr & "LÜTFEN SINIF BİLGİSİNİ DÜZELTİP TEKRAR DENEYİNİZ.", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "ŞUBE HATALI")
                 End If

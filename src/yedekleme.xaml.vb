@@ -92,7 +92,6 @@ Public Class yedekleme
 
         ' Date.Parse follows the current culture and throws FormatException on text it cannot
         ' read.
-        Dim donus As Date = Date.Parse(veri)
-        Return donus
+        Return Date.Parse(veri)
     End Function
 End Class
