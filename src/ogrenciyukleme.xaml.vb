@@ -414,13 +414,13 @@ Public Class ogrenciyukleme
                             basla.geneldegiskenler.baglanti.Open()
 
 
-                            Dim silkomut As OleDbCommand
-                            silkomut = New OleDbCommand(query, basla.geneldegiskenler.baglanti)
-                            silkomut.Parameters.AddWithValue("kod", satirlar(a).veri(3).ToUpper)
-                            silkomut.Parameters.AddWithValue("sinifi", satirlar(a).veri(2).ToUpper)
-                            silkomut.Parameters.AddWithValue("numarasi", satirlar(a).veri(1).ToUpper)
-                            silkomut.Parameters.AddWithValue("adisoyadi", satirlar(a).veri(0).ToUpper)
-                            silkomut.ExecuteNonQuery()
+                            Dim eklekomut As OleDbCommand
+                            eklekomut = New OleDbCommand(query, basla.geneldegiskenler.baglanti)
+                            eklekomut.Parameters.AddWithValue("kod", satirlar(a).veri(3).ToUpper)
+                            eklekomut.Parameters.AddWithValue("sinifi", satirlar(a).veri(2).ToUpper)
+                            eklekomut.Parameters.AddWithValue("numarasi", satirlar(a).veri(1).ToUpper)
+                            eklekomut.Parameters.AddWithValue("adisoyadi", satirlar(a).veri(0).ToUpper)
+                            eklekomut.ExecuteNonQuery()
 
                             basla.geneldegiskenler.baglanti.Close()
                             ' The saved row is shown at once; the whole list is reloaded from the
@@ -482,13 +482,13 @@ Public Class ogrenciyukleme
                 basla.geneldegiskenler.baglanti.Open()
 
 
-                Dim silkomut As OleDbCommand
-                silkomut = New OleDbCommand(query, basla.geneldegiskenler.baglanti)
-                silkomut.Parameters.AddWithValue("kod", kurumkodu.Text.ToUpper)
-                silkomut.Parameters.AddWithValue("sinifi", ComboBox1.Text.ToUpper)
-                silkomut.Parameters.AddWithValue("numarasi", ogrencino.Text.ToUpper)
-                silkomut.Parameters.AddWithValue("adisoyadi", ogrenciadi.Text.ToUpper)
-                silkomut.ExecuteNonQuery()
+                Dim eklekomut As OleDbCommand
+                eklekomut = New OleDbCommand(query, basla.geneldegiskenler.baglanti)
+                eklekomut.Parameters.AddWithValue("kod", kurumkodu.Text.ToUpper)
+                eklekomut.Parameters.AddWithValue("sinifi", ComboBox1.Text.ToUpper)
+                eklekomut.Parameters.AddWithValue("numarasi", ogrencino.Text.ToUpper)
+                eklekomut.Parameters.AddWithValue("adisoyadi", ogrenciadi.Text.ToUpper)
+                eklekomut.ExecuteNonQuery()
 
 
                 basla.geneldegiskenler.baglanti.Close()
