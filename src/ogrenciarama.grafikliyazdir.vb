@@ -68,9 +68,9 @@ Partial Public Class ogrenciarama
 
         ' These rules end at x = 1140 whatever solbosluk is, while the right border sits at
         ' solbosluk + 1115. Moving solbosluk shifts the grid but not the right end of these rules.
-        ev.Graphics.DrawLine(cizgi, (solbosluk), (ustbosluk + satiraraligi * 5), 1140, (ustbosluk + satiraraligi * 5))
-        ev.Graphics.DrawLine(cizgi, (solbosluk), (ustbosluk + satiraraligi * 6), 1140, (ustbosluk + satiraraligi * 6))
-        ev.Graphics.DrawLine(cizgi, (solbosluk), (ustbosluk + satiraraligi * 7), 1140, (ustbosluk + satiraraligi * 7))
+        ev.Graphics.DrawLine(cizgi, solbosluk, ustbosluk + satiraraligi * 5, 1140, ustbosluk + satiraraligi * 5)
+        ev.Graphics.DrawLine(cizgi, solbosluk, ustbosluk + satiraraligi * 6, 1140, ustbosluk + satiraraligi * 6)
+        ev.Graphics.DrawLine(cizgi, solbosluk, ustbosluk + satiraraligi * 7, 1140, ustbosluk + satiraraligi * 7)
         ' Every table row is printed, not only the selected one. HasMorePages is never set, so the
         ' output is always one page and rows below the printable area are lost.
         For i = 0 To basla.geneldegiskenler.veritablosuogrenciarama.Rows.Count - 1
@@ -117,7 +117,7 @@ Partial Public Class ogrenciarama
 
             ' The rule under exam i sits at row 8 + i and closes the row whose text was drawn at
             ' row 7 + i.
-            ev.Graphics.DrawLine(cizgi, (solbosluk), (ustbosluk + satiraraligi * (8 + i)), 1140, (ustbosluk + satiraraligi * (8 + i)))
+            ev.Graphics.DrawLine(cizgi, solbosluk, ustbosluk + satiraraligi * (8 + i), 1140, ustbosluk + satiraraligi * (8 + i))
 
         Next
 
@@ -125,41 +125,41 @@ Partial Public Class ogrenciarama
         ' exactly on the last horizontal rule only while satiraraligi is 15. With 3 exams satirsay
         ' is 5, so the lines run 75 down from row 5 and stop at row 10, where the rule under the
         ' third exam (row 8 + 2) sits.
-        ev.Graphics.DrawLine(cizgi, (solbosluk), (ustbosluk + satiraraligi * 5), (solbosluk), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 110), (ustbosluk + satiraraligi * 5), (solbosluk + 110), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 185), (ustbosluk + satiraraligi * 5), (solbosluk + 185), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 305), (ustbosluk + satiraraligi * 5), (solbosluk + 305), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 380), (ustbosluk + satiraraligi * 5), (solbosluk + 380), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 455), (ustbosluk + satiraraligi * 5), (solbosluk + 455), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 530), (ustbosluk + satiraraligi * 5), (solbosluk + 530), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 605), (ustbosluk + satiraraligi * 5), (solbosluk + 605), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 680), (ustbosluk + satiraraligi * 5), (solbosluk + 680), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 755), (ustbosluk + satiraraligi * 5), (solbosluk + 755), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 830), (ustbosluk + satiraraligi * 5), (solbosluk + 830), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 890), (ustbosluk + satiraraligi * 5), (solbosluk + 890), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 1115), (ustbosluk + satiraraligi * 5), (solbosluk + 1115), (ustbosluk + satiraraligi * 5 + 15 * satirsay))
+        ev.Graphics.DrawLine(cizgi, solbosluk, ustbosluk + satiraraligi * 5, solbosluk, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 110, ustbosluk + satiraraligi * 5, solbosluk + 110, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 185, ustbosluk + satiraraligi * 5, solbosluk + 185, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 305, ustbosluk + satiraraligi * 5, solbosluk + 305, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 380, ustbosluk + satiraraligi * 5, solbosluk + 380, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 455, ustbosluk + satiraraligi * 5, solbosluk + 455, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 530, ustbosluk + satiraraligi * 5, solbosluk + 530, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 605, ustbosluk + satiraraligi * 5, solbosluk + 605, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 680, ustbosluk + satiraraligi * 5, solbosluk + 680, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 755, ustbosluk + satiraraligi * 5, solbosluk + 755, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 830, ustbosluk + satiraraligi * 5, solbosluk + 830, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 890, ustbosluk + satiraraligi * 5, solbosluk + 890, ustbosluk + satiraraligi * 5 + 15 * satirsay)
+        ev.Graphics.DrawLine(cizgi, solbosluk + 1115, ustbosluk + satiraraligi * 5, solbosluk + 1115, ustbosluk + satiraraligi * 5 + 15 * satirsay)
 
         ' These split each 75-wide subject block into D, Y and N cells at +20 and +40. They start
         ' at row 6, one row below the outer rules, so the subject title row stays unbroken. Using
         ' satirsay - 1 makes them end on the same bottom row as the outer rules.
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 305 + 20), (ustbosluk + satiraraligi * 6), (solbosluk + 305 + 20), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 305 + 40), (ustbosluk + satiraraligi * 6), (solbosluk + 305 + 40), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 380 + 20), (ustbosluk + satiraraligi * 6), (solbosluk + 380 + 20), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 380 + 40), (ustbosluk + satiraraligi * 6), (solbosluk + 380 + 40), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 455 + 20), (ustbosluk + satiraraligi * 6), (solbosluk + 455 + 20), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 455 + 40), (ustbosluk + satiraraligi * 6), (solbosluk + 455 + 40), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 530 + 20), (ustbosluk + satiraraligi * 6), (solbosluk + 530 + 20), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 530 + 40), (ustbosluk + satiraraligi * 6), (solbosluk + 530 + 40), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 605 + 20), (ustbosluk + satiraraligi * 6), (solbosluk + 605 + 20), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 605 + 40), (ustbosluk + satiraraligi * 6), (solbosluk + 605 + 40), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 680 + 20), (ustbosluk + satiraraligi * 6), (solbosluk + 680 + 20), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 680 + 40), (ustbosluk + satiraraligi * 6), (solbosluk + 680 + 40), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 755 + 20), (ustbosluk + satiraraligi * 6), (solbosluk + 755 + 20), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 755 + 40), (ustbosluk + satiraraligi * 6), (solbosluk + 755 + 40), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 890 + 41), (ustbosluk + satiraraligi * 6), (solbosluk + 890 + 41), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 890 + 82), (ustbosluk + satiraraligi * 6), (solbosluk + 890 + 82), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 890 + 123), (ustbosluk + satiraraligi * 6), (solbosluk + 890 + 123), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
-        ev.Graphics.DrawLine(cizgi, (solbosluk + 890 + 174), (ustbosluk + satiraraligi * 6), (solbosluk + 890 + 174), (ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1)))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 305 + 20, ustbosluk + satiraraligi * 6, solbosluk + 305 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 305 + 40, ustbosluk + satiraraligi * 6, solbosluk + 305 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 380 + 20, ustbosluk + satiraraligi * 6, solbosluk + 380 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 380 + 40, ustbosluk + satiraraligi * 6, solbosluk + 380 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 455 + 20, ustbosluk + satiraraligi * 6, solbosluk + 455 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 455 + 40, ustbosluk + satiraraligi * 6, solbosluk + 455 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 530 + 20, ustbosluk + satiraraligi * 6, solbosluk + 530 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 530 + 40, ustbosluk + satiraraligi * 6, solbosluk + 530 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 605 + 20, ustbosluk + satiraraligi * 6, solbosluk + 605 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 605 + 40, ustbosluk + satiraraligi * 6, solbosluk + 605 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 680 + 20, ustbosluk + satiraraligi * 6, solbosluk + 680 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 680 + 40, ustbosluk + satiraraligi * 6, solbosluk + 680 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 755 + 20, ustbosluk + satiraraligi * 6, solbosluk + 755 + 20, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 755 + 40, ustbosluk + satiraraligi * 6, solbosluk + 755 + 40, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 890 + 41, ustbosluk + satiraraligi * 6, solbosluk + 890 + 41, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 890 + 82, ustbosluk + satiraraligi * 6, solbosluk + 890 + 82, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 890 + 123, ustbosluk + satiraraligi * 6, solbosluk + 890 + 123, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
+        ev.Graphics.DrawLine(cizgi, solbosluk + 890 + 174, ustbosluk + satiraraligi * 6, solbosluk + 890 + 174, ustbosluk + satiraraligi * 6 + 15 * (satirsay - 1))
         font1.Dispose()
         font2.Dispose()
         cizgi.Dispose()
