@@ -396,13 +396,13 @@ Public Class ogrenciyukleme
                         ' the same institution code, whatever the class or name. Such rows are
                         ' skipped and counted, not updated.
                         Dim ikincikontrol As Boolean = False
-                        Dim kyorankontrolkomutu As String = "select * from ogrenciler"
-                        komut = New OleDbCommand(kyorankontrolkomutu, basla.geneldegiskenler.baglanti)
+                        Dim kayitkontrolkomutu As String = "select * from ogrenciler"
+                        komut = New OleDbCommand(kayitkontrolkomutu, basla.geneldegiskenler.baglanti)
                         basla.geneldegiskenler.baglanti.Open()
-                        Dim kyorankontrokreader As OleDbDataReader = komut.ExecuteReader
-                        While kyorankontrokreader.Read
-                            If satirlar(a).veri(1).ToUpper = kyorankontrokreader(2).ToString.ToUpper Then
-                                If satirlar(a).veri(3).ToUpper = kyorankontrokreader(0).ToString.ToUpper Then
+                        Dim kayitkontrolreader As OleDbDataReader = komut.ExecuteReader
+                        While kayitkontrolreader.Read
+                            If satirlar(a).veri(1).ToUpper = kayitkontrolreader(2).ToString.ToUpper Then
+                                If satirlar(a).veri(3).ToUpper = kayitkontrolreader(0).ToString.ToUpper Then
                                     ikincikontrol = True
                                 End If
                             End If
@@ -458,7 +458,6 @@ Public Class ogrenciyukleme
     End Sub
     Private Sub kaydet_Click(sender As Object, e As RoutedEventArgs) Handles kaydet.Click
         Dim sonuc As Integer = 0
-        Dim birdahakiindex As Boolean = True
         ' All four fields must be filled; the class comes from the list loaded for the chosen
         ' institution.
         If kurumkodu.Text = "" Or ComboBox1.Text = "" Or ogrencino.Text = "" Or ogrenciadi.Text = "" Then
